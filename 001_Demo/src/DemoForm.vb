@@ -56,7 +56,7 @@ Public Class DemoForm
     End Sub
 
 
-    Private Sub ctlUrlSmsToolkit_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
+    Private Sub ctlUrlSmsToolkit_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles ctlUrlSmsToolkit.LinkClicked
         Dim url As String
         url = "http://www.activexperts.com/xmstoolkit"
         System.Diagnostics.Process.Start(url)

@@ -656,7 +656,7 @@ namespace Demo
 
 			// Needs the toolkit's registry key and its InstallRoot value; the result is
 			// InstallRoot followed by "\Providers".
-			rKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\\ActiveXperts\\SMS and MMS Toolkit", false);
+			rKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\\BradeNor\\SMS and MMS Toolkit", false);
 			strRegInstallPath = rKey.GetValue("InstallRoot").ToString();
 
 			// Append for Providers sub directory

@@ -693,7 +693,7 @@ namespace Demo
 
 		private string GetProvidersDirectory()
 		{
-			RegistryKey regKey = Registry.LocalMachine.OpenSubKey("Software\\ActiveXperts\\SMS and MMS Toolkit", false);
+			RegistryKey regKey = Registry.LocalMachine.OpenSubKey("Software\\BradeNor\\SMS and MMS Toolkit", false);
 			// An InstallRoot value R gives R\Providers.
 			string sInstPath = regKey.GetValue("InstallRoot").ToString();
 			sInstPath += "\\Providers";

@@ -86,7 +86,7 @@ namespace HttpPostDemo
             // every setting by hand.
             if (strProviderHost == "")
             {
-                LoadProviderConfigFromFile(objHttpProtocol, GetProvidersDirectory() + @"\Providers\Sms\Http\activexperts.http", ref strProviderHost, ref numProviderPort, ref strURLText, ref strURLBinary, ref strURLUnicode, ref strMatchError, ref strMatchSuccess);
+                LoadProviderConfigFromFile(objHttpProtocol, GetProvidersDirectory() + @"\Providers\Sms\Http\bradenor.http", ref strProviderHost, ref numProviderPort, ref strURLText, ref strURLBinary, ref strURLUnicode, ref strMatchError, ref strMatchSuccess);
             }
             else
             {
@@ -150,7 +150,7 @@ namespace HttpPostDemo
         /// </summary>
         private static string GetProvidersDirectory()
         {
-            RegistryKey key = Registry.LocalMachine.OpenSubKey(@"Software\ActiveXperts\SMS and MMS Toolkit", false);
+            RegistryKey key = Registry.LocalMachine.OpenSubKey(@"Software\BradeNor\SMS and MMS Toolkit", false);
             string str = key.GetValue("InstallRoot").ToString();
             key.Close();
             return str;

@@ -97,7 +97,7 @@ Private Sub ReadSmppProvider(ByVal objSmppProtocol As Object, _
     ' An empty line selects the settings file instead of asking for port and login.
     If (strServer = "") Then
       LoadProviderConfigFromFile(objSmppProtocol, _
-      GetProvidersDirectory() & "\\Providers\\Sms\\Smpp\\" & "activexperts.smpp", _
+      GetProvidersDirectory() & "\\Providers\\Sms\\Smpp\\" & "bradenor.smpp", _
                                  strServer, _
                                  numPort, _
                                  strSystemID, _
@@ -206,7 +206,7 @@ Private Sub ReadSmppProvider(ByVal objSmppProtocol As Object, _
     'Open regkey
     Dim regkey As RegistryKey
     ' The key is opened read-only and closed once the install root is read.
-    regkey = Registry.LocalMachine.OpenSubKey("Software\ActiveXperts\SMS and MMS Toolkit", False)
+    regkey = Registry.LocalMachine.OpenSubKey("Software\BradeNor\SMS and MMS Toolkit", False)
     GetProvidersDirectory = regkey.GetValue("InstallRoot").ToString()
     regkey.Close()
 

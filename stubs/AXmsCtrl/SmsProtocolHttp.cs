@@ -1,5 +1,7 @@
 // Stand-in for the toolkit control: SmsProtocolHttp.
 using System;
+using System.IO;
+using System.Net;
 
 namespace AXmsCtrl
 {
@@ -37,9 +39,43 @@ namespace AXmsCtrl
             get { return new string[] { "ProviderHost", "ProviderPort", "URLText", "URLBinary", "URLUnicode", "ProviderSuccessResponse", "ProviderErrorResponse" }; }
         }
 
+        /// <summary>GETs the template for the message's format, its fields filled in, and matches the answer.</summary>
         public string Send(ref object objMessage)
         {
-            numLastError = E_PROTOCOL;
+            SmsMessageClass objSms = objMessage as SmsMessageClass;
+            ProviderResponse = "";
+            if (objSms == null)
+            {
+                numLastError = E_INVALIDDATA;
+                return "";
+            }
+            string strTemplate = SmsConstantsClass.IsUnicode(objSms.Format) ? URLUnicode
+                : SmsConstantsClass.IsData(objSms.Format) ? URLBinary : URLText;
+            string strUrl = "http://" + ResolveHost(ProviderHost) + ":" + ProviderPort + strTemplate
+                .Replace("%MESSAGEDATA%", Uri.EscapeDataString(objSms.Data))
+                .Replace("%MESSAGERECIPIENT%", Uri.EscapeDataString(objSms.Recipient))
+                .Replace("%MESSAGESENDER%", Uri.EscapeDataString(objSms.Sender));
+            Log("GET " + strUrl);
+            try
+            {
+                HttpWebRequest objRequest = (HttpWebRequest)WebRequest.Create(strUrl);
+                objRequest.Timeout = 30000;
+                using (WebResponse objResponse = objRequest.GetResponse())
+                using (StreamReader objReader = new StreamReader(objResponse.GetResponseStream()))
+                {
+                    ProviderResponse = objReader.ReadToEnd();
+                }
+            }
+            catch (Exception e)
+            {
+                Log("Failed: " + e.Message);
+                numLastError = E_CONNECT;
+                return "";
+            }
+            Log("Answer: " + ProviderResponse);
+            bool bError = ProviderErrorResponse != "" && ProviderResponse.Contains(ProviderErrorResponse);
+            bool bSuccess = ProviderSuccessResponse == "" || ProviderResponse.Contains(ProviderSuccessResponse);
+            numLastError = (bSuccess && !bError) ? E_OK : E_PROVIDERERROR;
             return "";
         }
     }

@@ -1,0 +1,68 @@
+// Stand-in for the toolkit control: what the objects that talk to a device (a modem) share.
+using System;
+using System.IO;
+using System.Text;
+
+namespace AXmsCtrl
+{
+    public abstract class DeviceProtocol : Toolkit
+    {
+        private static readonly string[] arrControlNames = { "NUL", "SOH", "STX", "ETX", "EOT", "ENQ", "ACK", "BEL",
+            "BS", "TAB", "LF", "VT", "FF", "CR", "SO", "SI", "DLE", "DC1", "DC2", "DC3", "DC4", "NAK", "SYN", "ETB",
+            "CAN", "EM", "SUB", "ESC", "FS", "GS", "RS", "US" };
+
+        public string Device { get; set; }
+
+        public override void Clear()
+        {
+            base.Clear();
+            Device = "";
+        }
+
+        public int GetDeviceCount()
+        {
+            numLastError = E_OK;
+            return ListDevices().Length;
+        }
+
+        public string GetDevice(int numIndex)
+        {
+            string[] arrDevices = ListDevices();
+            if (numIndex < 0 || numIndex >= arrDevices.Length)
+            {
+                numLastError = E_DEVICE;
+                return "";
+            }
+            numLastError = E_OK;
+            return arrDevices[numIndex];
+        }
+
+        /// <summary>Opens the device: its store folder, created when needed; null (E_DEVICE) without a device.</summary>
+        protected string OpenDevice()
+        {
+            try
+            {
+                if (Device == "")
+                    throw new IOException("No device");
+                string strFolder = DeviceFolder(Device);
+                Directory.CreateDirectory(strFolder);
+                Log("Device " + Device + " opened");
+                return strFolder;
+            }
+            catch (Exception)
+            {
+                numLastError = E_DEVICE;
+                return null;
+            }
+        }
+
+        /// <summary>A line or frame with its control characters written as &lt;STX&gt;, &lt;CR&gt; and so on.</summary>
+        protected static string Readable(string strText)
+        {
+            StringBuilder objText = new StringBuilder();
+            foreach (char c in strText)
+                objText.Append(c < 32 ? "<" + arrControlNames[c] + ">" : c.ToString());
+            return objText.ToString();
+        }
+    }
+}
