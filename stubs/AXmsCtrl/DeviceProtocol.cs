@@ -2,6 +2,7 @@
 using System;
 using System.IO;
 using System.Text;
+using System.Text.RegularExpressions;
 
 namespace AXmsCtrl
 {
@@ -54,6 +55,16 @@ namespace AXmsCtrl
                 numLastError = E_DEVICE;
                 return null;
             }
+        }
+
+        /// <summary>Accepts a PIN of 4 to 8 digits.</summary>
+        public void EnterPin(string strPin)
+        {
+            if (OpenDevice() == null)
+                return;
+            Log("> AT+CPIN=\"" + new string('*', (strPin ?? "").Length) + "\"");
+            numLastError = Regex.IsMatch(strPin ?? "", "^[0-9]{4,8}$") ? E_OK : E_INVALIDPIN;
+            Log(numLastError == E_OK ? "< OK" : "< +CME ERROR: 16");
         }
 
         /// <summary>A line or frame with its control characters written as &lt;STX&gt;, &lt;CR&gt; and so on.</summary>

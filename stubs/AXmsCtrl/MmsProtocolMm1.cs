@@ -3,7 +3,6 @@
 using System;
 using System.Collections.Generic;
 using System.Net;
-using System.Text.RegularExpressions;
 
 namespace AXmsCtrl
 {
@@ -33,21 +32,6 @@ namespace AXmsCtrl
             ProviderAPNPassword = "";
             ProviderWAPGateway = "";
             ProviderResponse = "";
-        }
-
-        protected override string[] ConfigProperties
-        {
-            get { return new string[] { "Device", "ProviderMMSC", "ProviderAPN", "ProviderAPNAccount", "ProviderAPNPassword", "ProviderWAPGateway" }; }
-        }
-
-        /// <summary>Accepts a PIN of 4 to 8 digits.</summary>
-        public void EnterPin(string strPin)
-        {
-            if (OpenDevice() == null)
-                return;
-            Log("> AT+CPIN=\"" + new string('*', (strPin ?? "").Length) + "\"");
-            numLastError = Regex.IsMatch(strPin ?? "", "^[0-9]{4,8}$") ? E_OK : E_INVALIDPIN;
-            Log(numLastError == E_OK ? "< OK" : "< +CME ERROR: 16");
         }
 
         /// <summary>Opens the data connection on the device's access point (ProviderAPN).</summary>

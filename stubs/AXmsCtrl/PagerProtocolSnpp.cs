@@ -27,11 +27,6 @@ namespace AXmsCtrl
             ProviderResponse = "";
         }
 
-        protected override string[] ConfigProperties
-        {
-            get { return new string[] { "Server", "ServerPort", "ServerTimeout" }; }
-        }
-
         /// <summary>PAGE, MESS and SEND after the greeting, then QUIT; the first answer that isn't 2xx refuses the page.</summary>
         public void Send(ref object objMessage)
         {

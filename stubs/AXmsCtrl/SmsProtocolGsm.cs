@@ -31,16 +31,6 @@ namespace AXmsCtrl
             DeleteAfterReceive = 0;
         }
 
-        /// <summary>Accepts a PIN of 4 to 8 digits.</summary>
-        public void EnterPin(string strPin)
-        {
-            if (OpenDevice() == null)
-                return;
-            Log("> AT+CPIN=\"" + new string('*', (strPin ?? "").Length) + "\"");
-            numLastError = Regex.IsMatch(strPin ?? "", @"^[0-9]{4,8}$") ? E_OK : E_INVALIDPIN;
-            Log(numLastError == E_OK ? "< OK" : "< +CME ERROR: 16");
-        }
-
         /// <summary>Reads SM.txt, ME.txt or both (MessageStorage 0, 1, 2): lines of sender, text and an optional "data" mark.</summary>
         public void Receive()
         {
@@ -122,14 +112,16 @@ namespace AXmsCtrl
             int numFormat = objSms.Format;
             string strData = objSms.Data ?? "";
             bool bUnicode = SmsConstantsClass.IsUnicode(numFormat);
-            // One part holds 160 GSM characters, 70 UCS-2 or 140 bytes (as hex); a multipart message 153 or 67 a part.
+            // One part holds 160 GSM characters, 70 UCS-2 or 140 bytes (as hex); a multipart message 153 or 67
+            // a part, and data with a header, which takes a concatenation element too, 134 bytes.
             int numMax = SmsConstantsClass.IsData(numFormat) ? 280 : bUnicode ? 70 : 160;
-            int numPart = SmsConstantsClass.IsMultipart(numFormat) && strData.Length > numMax ? (bUnicode ? 67 : 153) : numMax;
+            bool bSplit = SmsConstantsClass.IsMultipart(numFormat) || numFormat == SmsConstantsClass.DATA_UDH;
+            int numPart = bSplit && strData.Length > numMax ? (SmsConstantsClass.IsData(numFormat) ? 268 : bUnicode ? 67 : 153) : numMax;
             if (!Regex.IsMatch(objSms.Recipient ?? "", @"^\+?[0-9]+$"))
                 numLastError = E_INVALIDRECIPIENT;
             else if (SmsConstantsClass.IsData(numFormat) && !Regex.IsMatch(strData, "^([0-9A-Fa-f]{2})*$"))
                 numLastError = E_INVALIDDATA;
-            else if (strData.Length > numMax && !SmsConstantsClass.IsMultipart(numFormat))
+            else if (strData.Length > numMax && !bSplit)
                 numLastError = E_MESSAGETOOLONG;
             else
                 numLastError = E_OK;

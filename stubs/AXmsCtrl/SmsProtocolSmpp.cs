@@ -76,7 +76,7 @@ namespace AXmsCtrl
 
         protected override string[] ConfigProperties
         {
-            get { return new string[] { "Server", "ServerPort", "SystemID", "SystemPassword", "SystemMode", "SystemVersion", "SystemType", "AddressRange", "SystemSourceAddress", "ServerTimeout", "ServerKeepAlive", "SystemThroughput", "SystemCharSet", "SystemSourceTON", "SystemSourceNPI", "SystemDestinationTON", "SystemDestinationNPI" }; }
+            get { return new string[] { "Server", "ServerPort", "SystemID", "SystemPassword", "SystemVersion", "SystemType", "AddressRange", "SystemSourceAddress", "ServerTimeout", "ServerKeepAlive", "SystemThroughput", "SystemCharSet", "SystemSourceTON", "SystemSourceNPI", "SystemDestinationTON", "SystemDestinationNPI" }; }
         }
 
         /// <summary>Opens the TCP link and binds in the SystemMode; ServerTimeout (ms) bounds each step.</summary>
@@ -196,17 +196,22 @@ namespace AXmsCtrl
             {
                 lstParts.Add(arrData);
             }
-            else if (SmsConstantsClass.IsMultipart(numFormat))
+            else if (SmsConstantsClass.IsMultipart(numFormat) || numFormat == SmsConstantsClass.DATA_UDH)
             {
-                // Concatenated parts: a UDH (IEI 0x00: reference, part count, part number) before each
-                // part, leaving 134 octets (67 UCS-2 characters) or 153 characters each.
-                int numPartLength = numMaxLength == 160 ? 153 : 134;
-                int numParts = (arrData.Length + numPartLength - 1) / numPartLength;
+                // Concatenated parts: a UDH before each part with the message's own header elements
+                // (DATA_UDH) and a concatenation element (IEI 0x00: reference, part count, part number),
+                // leaving 134 octets (67 UCS-2 characters) or 153 characters, less those elements.
+                int numHeader = numFormat == SmsConstantsClass.DATA_UDH ? Math.Min(arrData[0] + 1, arrData.Length) : 1;
+                int numPartLength = (numMaxLength == 160 ? 153 : 134) - (numHeader - 1);
+                int numParts = (arrData.Length - numHeader + numPartLength - 1) / numPartLength;
                 numConcatReference = (numConcatReference + 1) & 0xFF;
                 for (int i = 0; i < numParts; i++)
                 {
-                    List<byte> lstPart = new List<byte> { 0x05, 0x00, 0x03, (byte)numConcatReference, (byte)numParts, (byte)(i + 1) };
-                    lstPart.AddRange(new ArraySegment<byte>(arrData, i * numPartLength, Math.Min(numPartLength, arrData.Length - i * numPartLength)));
+                    List<byte> lstPart = new List<byte> { (byte)(numHeader + 4) };
+                    lstPart.AddRange(new ArraySegment<byte>(arrData, 1, numHeader - 1));
+                    lstPart.AddRange(new byte[] { 0x00, 0x03, (byte)numConcatReference, (byte)numParts, (byte)(i + 1) });
+                    int numStart = numHeader + i * numPartLength;
+                    lstPart.AddRange(new ArraySegment<byte>(arrData, numStart, Math.Min(numPartLength, arrData.Length - numStart)));
                     lstParts.Add(lstPart.ToArray());
                 }
                 objShort.numEsmClass = SmppPdu.ESM_UDHI;
