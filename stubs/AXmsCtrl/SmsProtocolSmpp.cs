@@ -201,14 +201,15 @@ namespace AXmsCtrl
                 // Concatenated parts: a UDH before each part with the message's own header elements
                 // (DATA_UDH) and a concatenation element (IEI 0x00: reference, part count, part number),
                 // leaving 134 octets (67 UCS-2 characters) or 153 characters, less those elements.
-                int numHeader = numFormat == SmsConstantsClass.DATA_UDH ? Math.Min(arrData[0] + 1, arrData.Length) : 1;
-                int numPartLength = (numMaxLength == 160 ? 153 : 134) - (numHeader - 1);
+                int numHeader = numFormat == SmsConstantsClass.DATA_UDH ? Math.Min(arrData[0] + 1, arrData.Length) : 0;
+                int numElements = Math.Max(0, numHeader - 1);
+                int numPartLength = (numMaxLength == 160 ? 153 : 134) - numElements;
                 int numParts = (arrData.Length - numHeader + numPartLength - 1) / numPartLength;
                 numConcatReference = (numConcatReference + 1) & 0xFF;
                 for (int i = 0; i < numParts; i++)
                 {
-                    List<byte> lstPart = new List<byte> { (byte)(numHeader + 4) };
-                    lstPart.AddRange(new ArraySegment<byte>(arrData, 1, numHeader - 1));
+                    List<byte> lstPart = new List<byte> { (byte)(numElements + 5) };
+                    lstPart.AddRange(new ArraySegment<byte>(arrData, 1, numElements));
                     lstPart.AddRange(new byte[] { 0x00, 0x03, (byte)numConcatReference, (byte)numParts, (byte)(i + 1) });
                     int numStart = numHeader + i * numPartLength;
                     lstPart.AddRange(new ArraySegment<byte>(arrData, numStart, Math.Min(numPartLength, arrData.Length - numStart)));

@@ -130,17 +130,29 @@ namespace CsTests
 
         static Ui()
         {
+            // The UI thread touches no static of this class, whose initialisation waits for it.
             var objReady = new ManualResetEvent(false);
+            Form objForm = null;
             var objThread = new Thread(() =>
             {
-                objHost = new Form { ShowInTaskbar = false, Opacity = 0 };
-                objHost.Load += (s, e) => objReady.Set();
-                Application.Run(objHost);
+                try
+                {
+                    objForm = new Form { ShowInTaskbar = false, Opacity = 0 };
+                    objForm.Load += (s, e) => objReady.Set();
+                    Application.Run(objForm);
+                }
+                finally
+                {
+                    objReady.Set();
+                }
             });
             objThread.SetApartmentState(ApartmentState.STA);
             objThread.IsBackground = true;
             objThread.Start();
             objReady.WaitOne();
+            objHost = objForm;
+            if (objHost == null || !objHost.IsHandleCreated)
+                throw new InvalidOperationException("no UI thread: is DISPLAY an X server?");
         }
 
         public static T Invoke<T>(Func<T> fnWork)
@@ -194,15 +206,47 @@ namespace CsTests
             Invoke(() => Application.DoEvents());
         }
 
+        /// <summary>Opens the dialog as its launcher does, runs the test on it, then closes what is open.</summary>
+        public static void Test<T>(T objForm, Action<T> fnTest) where T : Form
+        {
+            Open(objForm);
+            try
+            {
+                fnTest(objForm);
+            }
+            finally
+            {
+                Invoke(() => Application.OpenForms.Cast<Form>().Where(f => f != objHost).Reverse().ToList().ForEach(f => f.Close()));
+                Idle();
+            }
+        }
+
+        /// <summary>Clicks a button that opens dialog T, lets fnFill set its controls and clicks the button fnFill returns.</summary>
+        public static void Answer<T>(Button objOpener, Func<T, Button> fnFill) where T : Form
+        {
+            ManualResetEvent evDone = Start(() => objOpener.PerformClick());
+            T objDialog = WaitFor<T>();
+            Click(Invoke(() => fnFill(objDialog)));
+            evDone.WaitOne(10000);
+        }
+
+        /// <summary>Starts work that opens a modal dialog; the event is set once the work has finished.</summary>
+        private static ManualResetEvent Start(Action fnWork)
+        {
+            var evDone = new ManualResetEvent(false);
+            Begin(() => { try { fnWork(); } finally { evDone.Set(); } });
+            return evDone;
+        }
+
         /// <summary>Answers the file dialog that the action opens with the given file name.</summary>
         public static void ChooseFile(Action fnOpensDialog, string strFile)
         {
-            Begin(fnOpensDialog);
+            ManualResetEvent evDone = Start(fnOpensDialog);
             Form objDialog = null;
             for (int i = 0; i < 200 && objDialog == null; i++)
             {
                 Thread.Sleep(50);
-                objDialog = Invoke(() => Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Visible && f.GetType().Name.Contains("FileDialog")));
+                objDialog = Invoke(() => Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Visible && f.GetType().FullName == "System.Windows.Forms.CommonDialog+DialogForm"));
             }
             if (objDialog == null)
                 throw new TimeoutException("no file dialog opened");
@@ -215,7 +259,7 @@ namespace CsTests
                 lstControls.OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = strFile;
                 lstControls.OfType<Button>().First(b => b.Text.Contains("Open") || b.Text.Contains("Save")).PerformClick();
             });
-            Idle();
+            evDone.WaitOne(10000);
         }
     }
 }
