@@ -1,4 +1,4 @@
-' 001 Demo (VB launcher): every one of its nine buttons opens its dialog.
+' 001 Demo (VB launcher): every one of its nine buttons opens its dialog; its link reaches its handler.
 Imports System.Windows.Forms
 Imports CsTests
 Imports Demo
@@ -24,6 +24,15 @@ Public Class DemoFormTests
         Finally
             Ui.Invoke(Sub() objLauncher.Close())
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub ToolkitLinkIsHandled()
+        Dim objLauncher As DemoForm = Ui.Invoke(Function() New DemoForm())
+        ' The handler hands the address to the desktop's opener, which Mono here can't start.
+        Dim objError As Exception = Record.Exception(Sub() Ui.Invoke(Sub() GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(objLauncher.ctlUrlSmsToolkit, {New LinkLabelLinkClickedEventArgs(objLauncher.ctlUrlSmsToolkit.Links(0))})))
+        Assert.Contains("ctlUrlSmsToolkit_LinkClicked", objError.ToString())
+        Ui.Invoke(Sub() objLauncher.Dispose())
     End Sub
 
     Private Shared Sub Check(Of T As Form)(objButton As Button)
