@@ -179,24 +179,5 @@ namespace AXmsCtrl
             }
             return strName;
         }
-
-        /// <summary>The folders of &lt;InstallRoot&gt;/Devices: the stand-in modems.</summary>
-        protected static string[] ListDevices()
-        {
-            string strDevices = Path.Combine(InstallRoot(), "Devices");
-            if (!Directory.Exists(strDevices))
-                return new string[0];
-            string[] arrDevices = Directory.GetDirectories(strDevices);
-            for (int i = 0; i < arrDevices.Length; i++)
-                arrDevices[i] = Path.GetFileName(arrDevices[i]);
-            Array.Sort(arrDevices, StringComparer.Ordinal);
-            return arrDevices;
-        }
-
-        /// <summary>The store of a device: &lt;InstallRoot&gt;/Devices/&lt;Device&gt;/.</summary>
-        protected static string DeviceFolder(string strDevice)
-        {
-            return Path.Combine(Path.Combine(InstallRoot(), "Devices"), strDevice);
-        }
     }
 }

@@ -1,4 +1,4 @@
-// Stand-in for the providers' servers: the accept loop that the HTTP, SNPP and SMTP servers share.
+// Stand-in for the providers' servers: the accept loop that the SMPP, HTTP, SNPP and SMTP servers share.
 using System;
 using System.Net;
 using System.Net.Sockets;

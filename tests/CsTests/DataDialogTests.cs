@@ -17,12 +17,12 @@ namespace CsTests
             Ui.Test(new SmsGsmForm(), f =>
             {
                 string strMessage = f.ctlMessage.Text;
-                var objRingtone = Opened<SmsDataRingtoneForm>(f.ctlRingTone);
+                var objRingtone = Ui.OpenBy<SmsDataRingtoneForm>(f.ctlRingTone);
                 Assert.Contains("name:defaults:notes", Refused(objRingtone, () => objRingtone.ctlRTTTL.Text = "c,e,g", objRingtone.ctlOK, objRingtone.ctlError));
                 Assert.Contains("x9", Refused(objRingtone, () => objRingtone.ctlRTTTL.Text = "Test:d=4,o=5,b=120:c,x9", objRingtone.ctlOK, objRingtone.ctlError));
                 Assert.Contains("z=3", Refused(objRingtone, () => objRingtone.ctlRTTTL.Text = "Test:z=3:c", objRingtone.ctlOK, objRingtone.ctlError));
                 Ui.Click(objRingtone.ctlCancel);
-                var objPicture = Opened<SmsDataPictureForm>(f.ctlPicture);
+                var objPicture = Ui.OpenBy<SmsDataPictureForm>(f.ctlPicture);
                 Assert.StartsWith("Cannot read the picture", Refused(objPicture, () => objPicture.ctlFile.Text = strNotPicture + ".missing", objPicture.ctlOK, objPicture.ctlError));
                 Assert.StartsWith("Cannot read the picture", Refused(objPicture, () => objPicture.ctlFile.Text = strNotPicture, objPicture.ctlOK, objPicture.ctlError));
                 Ui.Click(objPicture.ctlCancel);
@@ -30,12 +30,6 @@ namespace CsTests
                 Assert.Equal(strMessage, f.ctlMessage.Text);
             });
             File.Delete(strNotPicture);
-        }
-
-        private static T Opened<T>(Button objOpener) where T : Form
-        {
-            Ui.Begin(() => objOpener.PerformClick());
-            return Ui.WaitFor<T>();
         }
 
         /// <summary>Types the input, clicks OK and gives the message shown; the dialog must stay open.</summary>

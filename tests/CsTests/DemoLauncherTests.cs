@@ -32,8 +32,7 @@ namespace CsTests
 
         private static void Check<T>(Button objButton) where T : Form
         {
-            Ui.Begin(() => objButton.PerformClick());
-            T objDialog = Ui.WaitFor<T>();
+            T objDialog = Ui.OpenBy<T>(objButton);
             Ui.Invoke(() => objDialog.Close());
             Ui.Idle();
         }

@@ -194,6 +194,13 @@ namespace CsTests
             return WaitFor<T>();
         }
 
+        /// <summary>Clicks a button that opens dialog T modally and waits until the dialog shows.</summary>
+        public static T OpenBy<T>(Button objOpener) where T : Form
+        {
+            Begin(() => objOpener.PerformClick());
+            return WaitFor<T>();
+        }
+
         /// <summary>Clicks a button and waits until the UI thread has handled it.</summary>
         public static void Click(Button objButton)
         {

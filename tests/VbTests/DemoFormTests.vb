@@ -36,8 +36,7 @@ Public Class DemoFormTests
     End Sub
 
     Private Shared Sub Check(Of T As Form)(objButton As Button)
-        Ui.Begin(Sub() objButton.PerformClick())
-        Dim objDialog As T = Ui.WaitFor(Of T)()
+        Dim objDialog As T = Ui.OpenBy(Of T)(objButton)
         Ui.Invoke(Sub() objDialog.Close())
         Ui.Idle()
     End Sub
