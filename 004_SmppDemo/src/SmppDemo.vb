@@ -54,6 +54,8 @@ Module SmppDemo
           delStatus = sms.QueryStatus(sRef)
           If sms.LastError <> 0 Then
             Console.WriteLine("Failed to check delivery, error: " & sms.LastError)
+            ' A failed query gives no status to wait on, so polling ends here.
+            Exit Do
           Else
             Console.WriteLine("Status (" & sRef & "): " & delStatus.Status.ToString() & _
                " (" & delStatus.StatusDescription & ")")

@@ -6,6 +6,7 @@ using System.Diagnostics;
 using System.IO;
 using System.Linq;
 using System.Net;
+using System.Net.Sockets;
 using System.Text.RegularExpressions;
 using System.Threading;
 using System.Web;
@@ -51,6 +52,33 @@ namespace CsTests
                     objProcess.Kill();
                 return strOutput + objError.Result;
             }
+        }
+    }
+
+    /// <summary>An SMSC whose link drops after one message: it answers the bind and the submit_sm, then closes.</summary>
+    public static class DroppingSmsc
+    {
+        /// <summary>Starts it for one connection; gives its port.</summary>
+        public static int Start()
+        {
+            var objListener = new TcpListener(IPAddress.Loopback, 0);
+            objListener.Start();
+            new Thread(() =>
+            {
+                using (TcpClient objClient = objListener.AcceptTcpClient())
+                {
+                    NetworkStream objStream = objClient.GetStream();
+                    foreach (string strBody in new[] { "SMSC", "1" })
+                    {
+                        AXmsCtrl.SmppPdu objPdu = AXmsCtrl.SmppPdu.Read(objStream);
+                        var objResponse = new AXmsCtrl.SmppPdu(objPdu.numCommand | AXmsCtrl.SmppPdu.RESP, AXmsCtrl.SmppPdu.ESME_ROK, objPdu.numSequence);
+                        objResponse.AddString(strBody);
+                        objResponse.Write(objStream);
+                    }
+                }
+                objListener.Stop();
+            }) { IsBackground = true }.Start();
+            return ((IPEndPoint)objListener.LocalEndpoint).Port;
         }
     }
 

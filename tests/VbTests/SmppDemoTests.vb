@@ -25,6 +25,16 @@ Public Class SmppDemoTests
     End Sub
 
     <Fact>
+    Public Sub LinkDroppedAfterSendEndsThePolling()
+        Dim numPort As Integer = DroppingSmsc.Start()
+        Dim strOutput As String = Repo.Run(strExe, "127.0.0.1" & vbLf & numPort & vbLf & "demo" & vbLf & "secret" & vbLf & "+31622222222" & vbLf & "n" & vbLf)
+        Assert.Contains("Message Reference: 1", strOutput)
+        Assert.Matches("Failed to check delivery, error: [1-9]", strOutput)
+        Assert.Contains("Disconnected.", strOutput)
+        Assert.Contains("Ready.", strOutput)
+    End Sub
+
+    <Fact>
     Public Sub EmptySystemIdIsRefusedAtConnect()
         Dim strOutput As String = Repo.Run(strExe, "127.0.0.1" & vbLf & vbLf & vbLf & "secret" & vbLf)
         Assert.Matches("Connect, result: [1-9]\d* \(", strOutput)
