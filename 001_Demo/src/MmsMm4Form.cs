@@ -551,9 +551,10 @@ namespace Demo
 
 			objMm4Protocol.ProviderHost = ctlHost.Text;
 			objMm4Protocol.ProviderDomain = ctlDomain.Text;
-			// A port that is not a whole number throws here, before the save dialog opens, so no
-			// file is written.
-			objMm4Protocol.ProviderPort = int.Parse(ctlPort.Text);
+			int numPort;
+			// An empty or non-numeric port is saved as 0.
+			int.TryParse(ctlPort.Text, out numPort);
+			objMm4Protocol.ProviderPort = numPort;
 
 			// Only store authentication details when selected
 			if(ctlAuthentication.Checked == true)
@@ -619,8 +620,10 @@ namespace Demo
 			// enables or disables the two fields.
 			objMm4Protocol.ProviderAccount = ctlAccount.Text;
 			objMm4Protocol.ProviderPassword = ctlPassword.Text;
-			// int.Parse throws on an empty or non-numeric port, so nothing is sent in that case.
-			objMm4Protocol.ProviderPort = int.Parse(ctlPort.Text);
+			int numPort;
+			// An empty or non-numeric port goes to the control as 0.
+			int.TryParse(ctlPort.Text, out numPort);
+			objMm4Protocol.ProviderPort = numPort;
 
 			// Point component to logfile
 			objMm4Protocol.LogFile = ctlLogFile.Text;
@@ -654,15 +657,15 @@ namespace Demo
 			Microsoft.Win32.RegistryKey rKey;
 			string strRegInstallPath;
 
-			// Needs the toolkit's registry key and its InstallRoot value; the result is
-			// InstallRoot followed by "\Providers".
+			// Reads the toolkit's registry key and its InstallRoot value (empty without them); the
+			// result is InstallRoot followed by "\Providers".
 			rKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\\BradeNor\\SMS and MMS Toolkit", false);
-			strRegInstallPath = rKey.GetValue("InstallRoot").ToString();
+			strRegInstallPath = Convert.ToString(rKey?.GetValue("InstallRoot"));
 
 			// Append for Providers sub directory
 			strRegInstallPath += "\\Providers";
 
-			rKey.Close();
+			rKey?.Close();
 
 			return strRegInstallPath;
 		}

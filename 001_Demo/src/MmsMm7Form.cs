@@ -694,10 +694,10 @@ namespace Demo
 		private string GetProvidersDirectory()
 		{
 			RegistryKey regKey = Registry.LocalMachine.OpenSubKey("Software\\BradeNor\\SMS and MMS Toolkit", false);
-			// An InstallRoot value R gives R\Providers.
-			string sInstPath = regKey.GetValue("InstallRoot").ToString();
+			// An InstallRoot value R gives R\Providers; without the key or the value, R is empty.
+			string sInstPath = Convert.ToString(regKey?.GetValue("InstallRoot"));
 			sInstPath += "\\Providers";
-			regKey.Close();
+			regKey?.Close();
 
 			return sInstPath;
 		}

@@ -283,8 +283,10 @@ namespace Demo
 
 			objSnppProtocol.Clear();
 			objSnppProtocol.Server = ctlServer.SelectedItem.ToString();
-			// int.Parse throws on an empty or non-numeric port, so nothing is sent in that case.
-			objSnppProtocol.ServerPort = int.Parse(ctlPort.Text);
+			int numPort;
+			// An empty or non-numeric port goes to the control as 0.
+			int.TryParse(ctlPort.Text, out numPort);
+			objSnppProtocol.ServerPort = numPort;
 			objSnppProtocol.ServerTimeout = 2000;
 
 			Cursor.Current = Cursors.WaitCursor;

@@ -70,18 +70,20 @@ namespace Demo
             this.objSmsMessage.Recipient = this.ctlMessageRecipient.Text;
             this.objSmsMessage.Data = this.ctlMessageText.Text;
             this.objDialupProtocol.Clear();
-            this.objDialupProtocol.Device = this.ctlDevices.SelectedItem.ToString();
+            this.objDialupProtocol.Device = this.ctlDevices.Text;
             // "Default" maps to speed 0. LoadProviderFromFile maps 0 back to "Default", so the
             // pair must stay in step.
-            if (this.ctlDeviceSpeed.SelectedItem.ToString() == "Default")
+            if (this.ctlDeviceSpeed.Text == "Default")
             {
                 this.objDialupProtocol.DeviceSpeed = 0;
             }
             else
             {
-                // Every item other than "Default" is a numeric literal, so int.Parse succeeds for
-                // them.
-                this.objDialupProtocol.DeviceSpeed = int.Parse(this.ctlDeviceSpeed.SelectedItem.ToString());
+                // A typed speed is used as typed; an empty box (no item selected), or a speed that
+                // is no number, gives 0 as "Default" does.
+                int numSpeed;
+                int.TryParse(this.ctlDeviceSpeed.Text, out numSpeed);
+                this.objDialupProtocol.DeviceSpeed = numSpeed;
             }
             this.objDialupProtocol.DeviceSettings = this.ctlDeviceFormat.SelectedIndex;
             this.objDialupProtocol.ProviderType = this.ctlProviderProtocol.SelectedIndex;
@@ -124,13 +126,15 @@ namespace Demo
             this.objDialupProtocol.Clear();
             this.objDialupProtocol.ProviderDialString = this.ctlProviderDialString.Text;
             this.objDialupProtocol.DeviceSettings = this.ctlDeviceFormat.SelectedIndex;
-            if (this.ctlDeviceSpeed.SelectedItem.ToString() == "Default")
+            if (this.ctlDeviceSpeed.Text == "Default")
             {
                 this.objDialupProtocol.DeviceSpeed = 0;
             }
             else
             {
-                this.objDialupProtocol.DeviceSpeed = int.Parse(this.ctlDeviceSpeed.SelectedItem.ToString());
+                int numSpeed;
+                int.TryParse(this.ctlDeviceSpeed.Text, out numSpeed);
+                this.objDialupProtocol.DeviceSpeed = numSpeed;
             }
             this.objDialupProtocol.ProviderType = this.ctlProviderProtocol.SelectedIndex;
             this.objDialupProtocol.ProviderPassword = this.ctlProviderPassword.Text;
@@ -221,10 +225,11 @@ namespace Demo
 
         private string GetProvidersDirectory()
         {
-            // Needs this HKLM key and its InstallRoot value. The key is opened read-only.
+            // Reads InstallRoot from this HKLM key, opened read-only; without the key or the value
+            // the folder is empty.
             RegistryKey key = Registry.LocalMachine.OpenSubKey(@"Software\BradeNor\SMS and MMS Toolkit", false);
-            string str = key.GetValue("InstallRoot").ToString();
-            key.Close();
+            string str = Convert.ToString(key?.GetValue("InstallRoot"));
+            key?.Close();
             return str;
         }
 

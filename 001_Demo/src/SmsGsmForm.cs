@@ -37,6 +37,13 @@ namespace Demo
                 {
                     components.Dispose();
                 }
+                // The dialogs made in the constructor are reused until this form goes.
+                objSendOptionsForm.Dispose();
+                objWapForm.Dispose();
+                objRingtoneForm.Dispose();
+                objPictureForm.Dispose();
+                objGsmReceiveOptionsForm.Dispose();
+                objPincodeForm.Dispose();
             }
             base.Dispose(disposing);
         }
@@ -583,10 +590,10 @@ namespace Demo
 
             // The protocol object is shared by every action, so device, speed and log file are
             // copied from the controls before each one.
-            objGsmProtocol.Device           = ctlDevices.SelectedItem.ToString();
+            objGsmProtocol.Device           = ctlDevices.Text;
             // Index 0 is "Default", which is not a number, so it maps to speed 0 instead of being
             // parsed.
-            objGsmProtocol.DeviceSpeed      = (ctlDeviceSpeed.SelectedIndex == 0) ? 0 : int.Parse(ctlDeviceSpeed.SelectedItem.ToString());
+            objGsmProtocol.DeviceSpeed      = (ctlDeviceSpeed.SelectedIndex == 0) ? 0 : ParseSpeed(ctlDeviceSpeed.Text);
             objGsmProtocol.LogFile          = ctlLogFile.Text;
 
             Cursor.Current = Cursors.WaitCursor;
@@ -604,8 +611,8 @@ namespace Demo
 
             // Clears the protocol object's state before new settings are applied.
             objGsmProtocol.Clear();
-            objGsmProtocol.Device           = ctlDevices.SelectedItem.ToString();
-            objGsmProtocol.DeviceSpeed      = (ctlDeviceSpeed.SelectedIndex == 0) ? 0 : int.Parse(ctlDeviceSpeed.SelectedItem.ToString());
+            objGsmProtocol.Device           = ctlDevices.Text;
+            objGsmProtocol.DeviceSpeed      = (ctlDeviceSpeed.SelectedIndex == 0) ? 0 : ParseSpeed(ctlDeviceSpeed.Text);
             objGsmProtocol.LogFile          = ctlLogFile.Text;
 
             objMessage.Clear();
@@ -696,6 +703,15 @@ namespace Demo
             }
         }
 
+        private static int ParseSpeed(string strSpeed)
+        {
+            // A typed speed is used as typed; an empty box, or a speed that is no number, gives 0
+            // (Default).
+            int numSpeed;
+            int.TryParse(strSpeed, out numSpeed);
+            return numSpeed;
+        }
+
         private void UpdateResult(int numResult)
         {
             // The result is shown as "code: description". For example, 0 gives "0: " followed by
@@ -757,14 +773,14 @@ namespace Demo
 
             // Start receiving
             objGsmProtocol.Clear();
-            objGsmProtocol.Device           = ctlDevices.SelectedItem.ToString();
+            objGsmProtocol.Device           = ctlDevices.Text;
             if (ctlDeviceSpeed.SelectedIndex == 0)
             {
                 objGsmProtocol.DeviceSpeed  = 0;
             }
             else
             {
-                objGsmProtocol.DeviceSpeed  = int.Parse(ctlDeviceSpeed.SelectedItem.ToString());
+                objGsmProtocol.DeviceSpeed  = ParseSpeed(ctlDeviceSpeed.Text);
             }
             objGsmProtocol.LogFile          = ctlLogFile.Text;
             // Storage and delete settings come from the reused receive options dialog.
@@ -829,8 +845,8 @@ namespace Demo
 
             Cursor.Current = Cursors.WaitCursor;
 
-            objGsmProtocol.Device = ctlDevices.SelectedItem.ToString();
-            objGsmProtocol.DeviceSpeed = (ctlDeviceSpeed.SelectedIndex == 0) ? 0 : int.Parse(ctlDeviceSpeed.SelectedItem.ToString());
+            objGsmProtocol.Device = ctlDevices.Text;
+            objGsmProtocol.DeviceSpeed = (ctlDeviceSpeed.SelectedIndex == 0) ? 0 : ParseSpeed(ctlDeviceSpeed.Text);
             objGsmProtocol.LogFile = ctlLogFile.Text;
 
             // Update the controls

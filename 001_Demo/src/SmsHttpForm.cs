@@ -407,8 +407,10 @@ namespace Demo
 
 			objHttpProtocol.Clear();
 			objHttpProtocol.ProviderHost = ctlServer.Text;
-			// int.Parse throws on an empty or non-numeric port, so nothing is sent in that case.
-			objHttpProtocol.ProviderPort = int.Parse(ctlServerPort.Text);
+			int numPort;
+			// An empty or non-numeric port goes to the control as 0.
+			int.TryParse(ctlServerPort.Text, out numPort);
+			objHttpProtocol.ProviderPort = numPort;
 			objHttpProtocol.URLText = ctlTemplateText.Text;
 			objHttpProtocol.URLUnicode = ctlTemplateUnicode.Text;
 			objHttpProtocol.ProviderSuccessResponse = ctlSuccessResponse.Text;
@@ -433,8 +435,8 @@ namespace Demo
 		{
 			// The demo account file lies under the toolkit's InstallRoot.
 			RegistryKey objKey = Registry.LocalMachine.OpenSubKey("Software\\BradeNor\\SMS and MMS Toolkit", false);
-			string strInstallRoot = objKey.GetValue("InstallRoot").ToString();
-			objKey.Close();
+			string strInstallRoot = Convert.ToString(objKey?.GetValue("InstallRoot"));
+			objKey?.Close();
 
 			string strFilename = strInstallRoot + "\\Utilities\\bradenor-labs.txt";
 			if (!File.Exists(strFilename))

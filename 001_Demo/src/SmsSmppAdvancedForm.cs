@@ -487,15 +487,19 @@ namespace Demo
 
         private void btnOK_Click(object sender, System.EventArgs e)
         {
+            // An empty, non-numeric or out-of-range number keeps the dialog open and every saved
+            // value as it was.
+            int numTimeout, numKeepAlive, numThroughput;
+            if (!int.TryParse(ctlServerTimeout.Text, out numTimeout) || !int.TryParse(ctlServerKeepAlive.Text, out numKeepAlive)
+                || !int.TryParse(ctlMaxThroughput.Text, out numThroughput))
+                return;
             if (ctlInterfaceVersion.SelectedIndex == 0) numAdvSystemVersion = 33;
             else if (ctlInterfaceVersion.SelectedIndex == 1) numAdvSystemVersion = 34;
             else if (ctlInterfaceVersion.SelectedIndex == 2) numAdvSystemVersion = 50;
             else numAdvSystemVersion = 33;
-            // int.Parse throws on empty, non-numeric or out-of-range text. The dialog then stays
-            // open, but numAdvSystemVersion has already been overwritten.
-            numAdvServerTimeout = int.Parse(ctlServerTimeout.Text);
-            numAdvServerKeepAlive = int.Parse(ctlServerKeepAlive.Text);
-            numAdvMaxThroughput = int.Parse(ctlMaxThroughput.Text);
+            numAdvServerTimeout = numTimeout;
+            numAdvServerKeepAlive = numKeepAlive;
+            numAdvMaxThroughput = numThroughput;
             strAdvSystemType = ctlSystemType.Text;
             // A SelectedIndex of -1 is stored as is when no list item is selected. Load later
             // feeds that -1 back, which clears the selection.

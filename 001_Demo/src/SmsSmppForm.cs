@@ -727,7 +727,10 @@ namespace Demo
 			// Update global configuration content
 			objSmppProtocol.Clear();
 			objSmppProtocol.Server = ctlServer.Text;
-			objSmppProtocol.ServerPort = System.Convert.ToInt32(ctlServerPort.Text);
+			int numPort;
+			// An empty or non-numeric port is saved as 0.
+			int.TryParse(ctlServerPort.Text, out numPort);
+			objSmppProtocol.ServerPort = numPort;
 			objSmppProtocol.SystemID = ctlSystemID.Text;
 			objSmppProtocol.SystemPassword = ctlSystemPassword.Text;
 			objSmppProtocol.SystemVersion = objSmppAdvancedForm.numAdvSystemVersion;
@@ -771,7 +774,10 @@ namespace Demo
 		private void ctlConnect_Click(object sender, System.EventArgs e)
 		{
 			objSmppProtocol.Server = ctlServer.Text;
-			objSmppProtocol.ServerPort = System.Convert.ToInt32(ctlServerPort.Text);
+			int numPort;
+			// An empty or non-numeric port goes to the control as 0.
+			int.TryParse(ctlServerPort.Text, out numPort);
+			objSmppProtocol.ServerPort = numPort;
 			objSmppProtocol.SystemID = ctlSystemID.Text;
 			objSmppProtocol.SystemPassword = ctlSystemPassword.Text;
 			// The combo box index is passed straight through as the mode. The item order added in
@@ -1029,9 +1035,9 @@ namespace Demo
 		private string GetProvidersDirectory()
 		{
             Microsoft.Win32.RegistryKey registryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\\BradeNor\\SMS and MMS Toolkit");
-			string installPath = registryKey.GetValue("InstallRoot").ToString();
+			string installPath = System.Convert.ToString(registryKey?.GetValue("InstallRoot"));
 			installPath += "\\Providers";
-			registryKey.Close();
+			registryKey?.Close();
 
 			return installPath;
 		}

@@ -51,6 +51,29 @@ namespace CsTests
             File.Delete(strFile);
         }
 
+        [Fact]
+        public void TypedDeviceWithoutSpeedSendsAndSaves()
+        {
+            string strFile = Path.Combine(Path.GetTempPath(), Guid.NewGuid() + ".dial");
+            try
+            {
+                Ui.Test(new SmsDialupForm(), f =>
+                {
+                    Ui.Invoke(() => { f.ctlDevices.SelectedIndex = f.ctlDeviceSpeed.SelectedIndex = -1; f.ctlDevices.Text = "COM9"; });
+                    Assert.Equal("0: Success", Send(f, 0, "0612345678"));
+                    Assert.True(Directory.Exists(Repo.PathOf("stubs/Devices/COM9")));
+                    Ui.ChooseFile(() => f.ctlSaveproviderConfig.PerformClick(), strFile);
+                    Assert.Equal("0: Success", f.ctlResult.Text);
+                });
+            }
+            finally
+            {
+                File.Delete(strFile);
+                if (Directory.Exists(Repo.PathOf("stubs/Devices/COM9")))
+                    Directory.Delete(Repo.PathOf("stubs/Devices/COM9"), true);
+            }
+        }
+
         private static string Send(SmsDialupForm f, int numProtocol, string strRecipient)
         {
             Ui.Invoke(() => { f.ctlProviderProtocol.SelectedIndex = numProtocol; f.ctlMessageRecipient.Text = strRecipient; });

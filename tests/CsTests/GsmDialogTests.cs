@@ -131,6 +131,28 @@ namespace CsTests
             });
         }
 
+        [Fact]
+        public void TypedDeviceAndSpeedSendReceiveAndQuery()
+        {
+            try
+            {
+                Ui.Test(new SmsGsmForm(), f =>
+                {
+                    Ui.Invoke(() => { f.ctlDevices.SelectedIndex = f.ctlDeviceSpeed.SelectedIndex = -1; f.ctlDevices.Text = "COM9"; f.ctlDeviceSpeed.Text = "14400"; });
+                    string[] arrRow = Send(f, "+31611111111", "Typed");
+                    Assert.Equal(arrRow[0] + "\t+31611111111\t0\tTyped", File.ReadAllText(Repo.PathOf("stubs/Devices/COM9/sent.txt")).Trim());
+                    Ui.Click(f.ctlQuerySent);
+                    Assert.Equal("0: Success", f.ctlResult.Text);
+                    Assert.Empty(Receive(f, 0, false));
+                });
+            }
+            finally
+            {
+                if (Directory.Exists(Repo.PathOf("stubs/Devices/COM9")))
+                    Directory.Delete(Repo.PathOf("stubs/Devices/COM9"), true);
+            }
+        }
+
         private static string Pin(SmsGsmForm f, string strPin)
         {
             Ui.Answer<PincodeForm>(f.ctlPincode, d => { d.ctlPincode.Text = strPin; return d.ctlOK; });

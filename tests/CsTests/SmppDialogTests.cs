@@ -20,6 +20,12 @@ namespace CsTests
                 Assert.Equal("v 3.4|10000|", Advanced(f, d => { d.ctlInterfaceVersion.SelectedIndex = 2; d.ctlSystemType.Text = "demo"; d.ctlCharacterSet.SelectedIndex = 3; return d.btnOK; }));
                 Assert.Equal("v 5.0|10000|demo", Advanced(f, d => { d.ctlSystemType.Text = "dropped"; return d.btnCancel; }));
                 Assert.Equal("v 5.0|10000|demo", Advanced(f, d => d.btnCancel));
+                SmsSmppAdvancedForm objAdvanced = Ui.OpenBy<SmsSmppAdvancedForm>(f.ctlAdvancedProviderSettings);
+                Ui.Invoke(() => { objAdvanced.ctlInterfaceVersion.SelectedIndex = 0; objAdvanced.ctlServerTimeout.Text = ""; });
+                Ui.Click(objAdvanced.btnOK);
+                Assert.True(objAdvanced.Visible);
+                Ui.Click(objAdvanced.btnCancel);
+                Assert.Equal("v 5.0|10000|demo", Advanced(f, d => d.btnCancel));
             });
         }
 
@@ -106,11 +112,15 @@ namespace CsTests
         }
 
         [Fact]
-        public void EmptySystemIdIsRefused()
+        public void EmptySystemIdOrPortIsRefused()
         {
             Ui.Test(new SmsSmppForm(), f =>
             {
                 Ui.Invoke(() => f.ctlSystemID.Text = "");
+                Connect(f, 0);
+                Assert.Matches("^[1-9][0-9]*: ", f.ctlResult.Text);
+                Assert.True(f.ctlConnect.Enabled && !f.ctlSend.Enabled);
+                Ui.Invoke(() => { f.ctlSystemID.Text = "demo"; f.ctlServerPort.Text = ""; });
                 Connect(f, 0);
                 Assert.Matches("^[1-9][0-9]*: ", f.ctlResult.Text);
                 Assert.True(f.ctlConnect.Enabled && !f.ctlSend.Enabled);
