@@ -53,7 +53,8 @@ Partial Class MmsMm4Form
 
         oMmsSlide.Clear()
         oMmsSlide.AddText(ctlMSG.Text)
-        oMmsSlide.AddAttachment(ctlAttachment.Text)
+        ' The attachment is a file of the site's App_Data folder, named by its file name
+        oMmsSlide.AddAttachment(If(ctlAttachment.Text = "", "", System.IO.Path.Combine(Server.MapPath("~/App_Data"), System.IO.Path.GetFileName(ctlAttachment.Text))))
 
         oMessage.Clear()
         oMessage.AddRecipient(ctlRecipient.Text, _
@@ -67,7 +68,8 @@ Partial Class MmsMm4Form
         objMm4Protocol.ProviderDomain = ctlDomain.Text
         objMm4Protocol.ProviderAccount = ctlAccount.Text
         objMm4Protocol.ProviderPassword = ctlPassword.Text
-        objMm4Protocol.ProviderPort = Integer.Parse(ctlPort.Text)
+        ' An empty or non-numeric port goes to the control as 0
+        Integer.TryParse(ctlPort.Text, objMm4Protocol.ProviderPort)
 
         objMm4Protocol.Send(oMessage)
 

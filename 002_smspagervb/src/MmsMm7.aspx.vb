@@ -54,7 +54,8 @@ Partial Class MmsMm7Form
 
         oMmsSlide.Clear()
         oMmsSlide.AddText(ctlMSG.Text)
-        oMmsSlide.AddAttachment(ctlAttachment.Text)
+        ' The attachment is a file of the site's App_Data folder, named by its file name
+        oMmsSlide.AddAttachment(If(ctlAttachment.Text = "", "", System.IO.Path.Combine(Server.MapPath("~/App_Data"), System.IO.Path.GetFileName(ctlAttachment.Text))))
 
         oMessage.Clear()
         oMessage.AddRecipient(ctlRecipient.Text, _

@@ -102,7 +102,8 @@ Public Class SmsHttpForm
 
         objHttpProtocol.Clear()
         objHttpProtocol.ProviderHost = ctlServer.Text
-        objHttpProtocol.ProviderPort = Integer.Parse(ctlServerPort.Text.ToString)
+        ' An empty or non-numeric port goes to the control as 0
+        Integer.TryParse(ctlServerPort.Text, objHttpProtocol.ProviderPort)
         objHttpProtocol.URLText = ctlTemplateText.Text
         objHttpProtocol.URLUnicode = ctlTemplateUnicode.Text
         objHttpProtocol.ProviderSuccessResponse = ctlSuccessResponse.Text
@@ -146,6 +147,7 @@ Public Class SmsHttpForm
         oReader.ReadLine()
         strGwAccount = oReader.ReadLine
         strGwPassword = oReader.ReadLine
+        oReader.Close()
 
         GetSmsDemoAccountInfo = True
 

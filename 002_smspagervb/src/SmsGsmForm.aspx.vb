@@ -107,7 +107,8 @@ Public Class SmsGsmForm
         objGsmProtocol.Clear()
 
         ' Set Device
-        objGsmProtocol.Device = ctlDevices.SelectedItem.ToString
+        ' An empty device list gives no device, which the control reports
+        objGsmProtocol.Device = ctlDevices.SelectedValue
 
         ' Set Speed
         If ctlDeviceSpeed.SelectedIndex = 0 Then

@@ -106,7 +106,8 @@ Public Class MmsMm1Form
         ' generate slide with attachment
         objSlide.Clear()
         objSlide.AddText(ctlMSG.Text)
-        objSlide.AddAttachment(ctlAttachment.Text, 0)
+        ' The attachment is a file of the site's App_Data folder, named by its file name
+        objSlide.AddAttachment(If(ctlAttachment.Text = "", "", System.IO.Path.Combine(Server.MapPath("~/App_Data"), System.IO.Path.GetFileName(ctlAttachment.Text))), 0)
 
         ' generate message
         objMmsMessage.Clear()
@@ -119,7 +120,8 @@ Public Class MmsMm1Form
         objMm1Protocol.Clear()
 
         ' set provider properties
-        objMm1Protocol.Device = ctlDevices.SelectedItem.ToString
+        ' An empty device list gives no device, which Connect reports
+        objMm1Protocol.Device = ctlDevices.SelectedValue
         objMm1Protocol.ProviderMMSC = ctlServer.Text
         objMm1Protocol.ProviderAPN = ctlAPN.Text
         objMm1Protocol.ProviderAPNAccount = ctlAPNLogin.Text

@@ -1,5 +1,6 @@
 using System;
 using System.ComponentModel;
+using System.IO;
 using System.Web;
 using System.Web.UI.WebControls;
 using System.Web.UI.HtmlControls;
@@ -105,7 +106,8 @@ namespace smspagercsharp
 
 			objMmsSlide.Clear();
 			objMmsSlide.AddText(ctlMSG.Text);
-			objMmsSlide.AddAttachment(ctlAttachment.Text, ref objSlideParam);
+			// The attachment is a file of the site's App_Data folder, named by its file name
+			objMmsSlide.AddAttachment(ctlAttachment.Text == "" ? "" : Path.Combine(Server.MapPath("~/App_Data"), Path.GetFileName(ctlAttachment.Text)), ref objSlideParam);
 
 			objMmsMessage.Clear();
 			objMmsMessage.AddRecipient(ctlRecipient.Text, objConstants.asMMS_RECIPIENT_TO);
@@ -116,7 +118,8 @@ namespace smspagercsharp
 			objMmsMessage.AddSlide(ref objSlideParam);
 
 			objMm1Protocol.Clear();
-			objMm1Protocol.Device				= ctlDevices.SelectedItem.ToString();
+			// An empty device list gives no device, which Connect reports
+			objMm1Protocol.Device				= ctlDevices.SelectedValue;
 			objMm1Protocol.ProviderMMSC			= ctlServer.Text;
 			objMm1Protocol.ProviderAPN			= ctlAPN.Text;
 			objMm1Protocol.ProviderAPNAccount	= ctlAPNLogin.Text;

@@ -1,5 +1,6 @@
 using System;
 using System.ComponentModel;
+using System.IO;
 using System.Web;
 using System.Web.UI.WebControls;
 using System.Web.UI.HtmlControls;
@@ -87,7 +88,8 @@ namespace smspagercsharp
 
 			objMmsSlide.Clear();
 			objMmsSlide.AddText(ctlMSG.Text);
-			objMmsSlide.AddAttachment(ctlAttachment.Text, ref objSlideParam);
+			// The attachment is a file of the site's App_Data folder, named by its file name
+			objMmsSlide.AddAttachment(ctlAttachment.Text == "" ? "" : Path.Combine(Server.MapPath("~/App_Data"), Path.GetFileName(ctlAttachment.Text)), ref objSlideParam);
 
 			objMmsMessage.Clear();
 			objMmsMessage.AddRecipient(ctlRecipient.Text, objConstants.asMMS_RECIPIENT_TO);
@@ -102,7 +104,10 @@ namespace smspagercsharp
 			objMm4Protocol.ProviderDomain = ctlDomain.Text;
 			objMm4Protocol.ProviderAccount = ctlAccount.Text;
 			objMm4Protocol.ProviderPassword = ctlPassword.Text;
-			objMm4Protocol.ProviderPort = int.Parse(ctlPort.Text);
+			int numPort;
+			// An empty or non-numeric port goes to the control as 0
+			int.TryParse(ctlPort.Text, out numPort);
+			objMm4Protocol.ProviderPort = numPort;
 
 			objSlideParam = objMmsMessage;
 			objMm4Protocol.Send(ref objSlideParam);

@@ -95,7 +95,10 @@ namespace smspagercsharp
 
 			objSnppProtocol.Clear();	
 			objSnppProtocol.Server		= ctlServer.SelectedItem.ToString();
-			objSnppProtocol.ServerPort	= int.Parse(ctlPort.Text.ToString());
+			int numPort;
+			// An empty or non-numeric port goes to the control as 0
+			int.TryParse(ctlPort.Text, out numPort);
+			objSnppProtocol.ServerPort	= numPort;
 			objSnppProtocol.ServerTimeout = 2000;
 
 			object pMsg = objPagerMessage;

@@ -109,7 +109,8 @@ namespace smspagercsharp
 			objSmsMessage.Data = ctlMSG.Text;
 			objSmsMessage.Format = (ctlUnicode.Checked == true ? objConstants.asMESSAGEFORMAT_UNICODE : objConstants.asMESSAGEFORMAT_TEXT);
 
-			objGsmProtocol.Device = ctlDevices.SelectedItem.ToString();
+			// An empty device list gives no device, which the control reports
+			objGsmProtocol.Device = ctlDevices.SelectedValue;
 			if(ctlDeviceSpeed.SelectedIndex == 0)
 			{
 				objGsmProtocol.DeviceSpeed = 0;

@@ -61,13 +61,14 @@ namespace smspagercsharp
 				string strPass = "";
 				GetSmsDemoAccountInfo( ref strAccount, ref strPass );
 
+				// The password stays on the server: the templates hold %PASSWORD%, which the send fills in
 				ctlServer.Text 			= "post.sms-provider.example";
 				ctlServerPort.Text 		= "8080";
 				ctlTemplateText.Text	= "/sendsms/default.asp?username=" + strAccount + 
-											"&password=" + strPass +
+											"&password=%PASSWORD%" +
 											"&text=%MESSAGEDATA%&to=%MESSAGERECIPIENT%&from=%MESSAGESENDER%";
 				ctlTemplateUnicode.Text = "/sendsms/default.asp?username=" + strAccount + 
-											"&password=" + strPass +
+											"&password=%PASSWORD%" +
 											"&text=%MESSAGEDATA%&to=%MESSAGERECIPIENT%&from=%MESSAGESENDER%&unicode=1";
 				ctlSuccessResponse.Text = "id:";
 				ctlErrorResponse.Text   = "ERR";
@@ -112,9 +113,16 @@ namespace smspagercsharp
 			
 			objHttpProtocol.Clear();
 			objHttpProtocol.ProviderHost            = ctlServer.Text;
-			objHttpProtocol.ProviderPort 			= int.Parse(ctlServerPort.Text.ToString());
-			objHttpProtocol.URLText					= ctlTemplateText.Text.ToString();
-			objHttpProtocol.URLUnicode				= ctlTemplateUnicode.Text.ToString();
+			int numPort;
+			// An empty or non-numeric port goes to the control as 0
+			int.TryParse(ctlServerPort.Text, out numPort);
+			objHttpProtocol.ProviderPort 			= numPort;
+			// %PASSWORD% takes the demo account's password, read here on the server
+			string strAccount = "";
+			string strPass = "";
+			GetSmsDemoAccountInfo( ref strAccount, ref strPass );
+			objHttpProtocol.URLText					= ctlTemplateText.Text.ToString().Replace( "%PASSWORD%", strPass );
+			objHttpProtocol.URLUnicode				= ctlTemplateUnicode.Text.ToString().Replace( "%PASSWORD%", strPass );
 			objHttpProtocol.ProviderSuccessResponse = ctlSuccessResponse.Text.ToString();
 			objHttpProtocol.ProviderErrorResponse	= ctlErrorResponse.Text.ToString();
 

@@ -50,14 +50,9 @@ namespace smspagercsharp
             // populate screen on initial load
             if ( ! Page.IsPostBack )
             {
-                string strAccount = "";
-                string strPass = "";
-                GetSmsDemoAccountInfo( ref strAccount, ref strPass );
-
+                // The demo account stays on the server: an empty System ID logs in with it
                 ctlServer.Text 			= "smpp.sms-provider.example";
                 ctlServerPort.Text 		= "2775";
-                ctlSystemID.Text		= strAccount;
-                ctlSystemPassword.Text 	= strPass;
                 ctlSystemType.Text 		= "SMPP";
                 ctlSourceAddress.Text 	= "+31600000000";
 
@@ -97,9 +92,16 @@ namespace smspagercsharp
 
             objSmppProtocol.Clear();
             objSmppProtocol.Server                      = ctlServer.Text;
-            objSmppProtocol.ServerPort	                = int.Parse(ctlServerPort.Text);
-            objSmppProtocol.SystemID		            = ctlSystemID.Text.ToString();
-            objSmppProtocol.SystemPassword 	            = ctlSystemPassword.Text.ToString();
+            int numPort;
+            // An empty or non-numeric port goes to the control as 0
+            int.TryParse(ctlServerPort.Text, out numPort);
+            objSmppProtocol.ServerPort	                = numPort;
+            string strAccount = ctlSystemID.Text.ToString();
+            string strPass = ctlSystemPassword.Text.ToString();
+            if ( strAccount == "" )
+                GetSmsDemoAccountInfo( ref strAccount, ref strPass );
+            objSmppProtocol.SystemID		            = strAccount;
+            objSmppProtocol.SystemPassword 	            = strPass;
             objSmppProtocol.SystemType 		            = ctlSystemType.Text.ToString();
             objSmppProtocol.SystemSourceAddress	        = ctlSourceAddress.Text.ToString();
 

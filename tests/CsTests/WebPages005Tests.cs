@@ -55,11 +55,13 @@ namespace CsTests
             Assert.StartsWith("ERR", objSent.Value("ctlResponse"));
         }
 
-        /// <summary>The default (missing) attachment and an empty recipient fail; the send with a file made here, or none, passes.</summary>
-        public static WebPage Mms(string strUrl, bool bFile, params string[] arrFields)
+        /// <summary>The default (missing) attachment, a file named by a path outside the site's App_Data and an empty recipient
+        /// fail; the send with a file of App_Data named by its name, or with none, passes.</summary>
+        public static WebPage Mms(string strUrl, string strSite, bool bFile, params string[] arrFields)
         {
-            string strFile = bFile ? Path.Combine(Path.GetTempPath(), Path.GetRandomFileName(), "picture.gif") : "";
-            if (bFile)
+            string strInside = Repo.PathOf(strSite + "/src/App_Data/picture.gif");
+            string strOutside = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName(), "outside.gif");
+            foreach (string strFile in new[] { strInside, strOutside })
             {
                 Directory.CreateDirectory(Path.GetDirectoryName(strFile));
                 File.WriteAllBytes(strFile, new byte[] { 0x47, 0x49, 0x46, 0x38, 0x39, 0x61 });
@@ -70,21 +72,22 @@ namespace CsTests
                 Assert.Equal(@"C:\Windows\system32\setup.bmp", objPage.Value("ctlAttachment"));
                 arrFields = arrFields.Concat(new[] { "ctlRecipient", strRecipient, "ctlSubject", "Hi", "ctlMSG", "Hello" }).ToArray();
                 Fails(Post(objPage, arrFields));
-                Fails(Post(objPage, arrFields, "ctlAttachment", strFile, "ctlRecipient", ""));
-                WebPage objSent = Post(objPage, arrFields, "ctlAttachment", strFile);
+                Fails(Post(objPage, arrFields, "ctlAttachment", strOutside));
+                Fails(Post(objPage, arrFields, "ctlAttachment", "picture.gif", "ctlRecipient", ""));
+                WebPage objSent = Post(objPage, arrFields, "ctlAttachment", bFile ? "picture.gif" : "");
                 Ok(objSent);
                 return objSent;
             }
             finally
             {
-                if (bFile)
-                    Directory.Delete(Path.GetDirectoryName(strFile), true);
+                File.Delete(strInside);
+                Directory.Delete(Path.GetDirectoryName(strOutside), true);
             }
         }
 
-        public static void Mm1(string strUrl)
+        public static void Mm1(string strUrl, string strSite)
         {
-            WebPage objSent = Mms(strUrl, true, "ctlDevices", "Standard Modem", "ctlServer", "http://127.0.0.1:8080/mms", "ctlAPN", "internet");
+            WebPage objSent = Mms(strUrl, strSite, true, "ctlDevices", "Standard Modem", "ctlServer", "http://127.0.0.1:8080/mms", "ctlAPN", "internet");
             Assert.Matches("^id: [0-9]+$", objSent.Value("ctlResponse"));
         }
 
@@ -97,6 +100,7 @@ namespace CsTests
     public class WebPages005Tests
     {
         private const string strBase = "http://127.0.0.1:8005/";
+        private const string strSite = "005_smspagercsharp";
 
         [Fact]
         public void GsmSendsUnicodeWithPinAndBadPinOrNoRecipientSendsNothing()
@@ -108,6 +112,28 @@ namespace CsTests
         public void HttpShowsGatewayIdAndErrorWithoutRecipient()
         {
             WebChecks.Http(strBase + "SmsHttpForm.aspx");
+        }
+
+        [Fact]
+        public void DemoAccountStaysOnTheServerAndSends()
+        {
+            string strAccountFile = Repo.PathOf("stubs/Utilities/bradenor-labs.txt");
+            Directory.CreateDirectory(Path.GetDirectoryName(strAccountFile));
+            File.WriteAllText(strAccountFile, "Demo account\ndemo\nkept-on-server\n");
+            try
+            {
+                WebPage objPage = WebPage.Open(strBase + "SmsHttpForm.aspx");
+                Assert.DoesNotContain("kept-on-server", objPage.Html);
+                WebChecks.Ok(WebChecks.Post(objPage, new[] { "ctlServer", "127.0.0.1", "ctlRecipient", WebChecks.strRecipient, "ctlMSG", "Hello" }));
+                objPage = WebPage.Open(strBase + "SmsSmppForm.aspx");
+                Assert.DoesNotContain("kept-on-server", objPage.Html);
+                Assert.Equal("", objPage.Value("ctlSystemID"));
+                WebChecks.Ok(WebChecks.Post(objPage, new[] { "ctlServer", "127.0.0.1", "ctlRecipient", WebChecks.strRecipient, "ctlMessage", "Hello" }));
+            }
+            finally
+            {
+                Directory.Delete(Path.GetDirectoryName(strAccountFile), true);
+            }
         }
 
         [Fact]
@@ -137,19 +163,31 @@ namespace CsTests
         [Fact]
         public void Mm1SendsToMmscAndShowsItsAnswer()
         {
-            WebChecks.Mm1(strBase + "MmsMm1Form.aspx");
+            WebChecks.Mm1(strBase + "MmsMm1Form.aspx", strSite);
+            string strDevices = Repo.PathOf("stubs/Devices");
+            Directory.Move(strDevices, strDevices + ".moved");
+            try
+            {
+                WebPage objPage = WebPage.Open(strBase + "MmsMm1Form.aspx");
+                Assert.Null(objPage.Value("ctlDevices"));
+                WebChecks.Fails(WebChecks.Post(objPage, new[] { "ctlAttachment", "", "ctlServer", "http://127.0.0.1:8080/mms", "ctlAPN", "internet" }));
+            }
+            finally
+            {
+                Directory.Move(strDevices + ".moved", strDevices);
+            }
         }
 
         [Fact]
         public void Mm4SendsToSmtpServer()
         {
-            WebChecks.Mms(strBase + "MmsMm4Form.aspx", true, "ctlHost", "127.0.0.1", "ctlDomain", "mms.example");
+            WebChecks.Mms(strBase + "MmsMm4Form.aspx", strSite, true, "ctlHost", "127.0.0.1", "ctlDomain", "mms.example");
         }
 
         [Fact]
         public void Mm7SendsToMmscWithoutAttachment()
         {
-            WebChecks.Mms(strBase + "MmsMm7Form.aspx", false, "ctlURL", "http://127.0.0.1:8080/mm7");
+            WebChecks.Mms(strBase + "MmsMm7Form.aspx", strSite, false, "ctlURL", "http://127.0.0.1:8080/mm7");
         }
 
         [Fact]

@@ -3,6 +3,7 @@ Imports CsTests
 
 Public Class WebPages002Tests
     Private Const strBase As String = "http://127.0.0.1:8002/"
+    Private Const strSite As String = "002_smspagervb"
 
     <Fact>
     Public Sub GsmSendsUnicodeWithPinAndBadPinOrNoRecipientSendsNothing()
@@ -16,17 +17,17 @@ Public Class WebPages002Tests
 
     <Fact>
     Public Sub Mm1SendsToMmscAndShowsItsAnswer()
-        WebChecks.Mm1(strBase & "mms_mm1.aspx")
+        WebChecks.Mm1(strBase & "mms_mm1.aspx", strSite)
     End Sub
 
     <Fact>
     Public Sub Mm4SendsToSmtpServer()
-        WebChecks.Mms(strBase & "MmsMm4.aspx", True, "ctlHost", "127.0.0.1", "ctlDomain", "mms.example")
+        WebChecks.Mms(strBase & "MmsMm4.aspx", strSite, True, "ctlHost", "127.0.0.1", "ctlDomain", "mms.example")
     End Sub
 
     <Fact>
     Public Sub Mm7SendsToMmscWithoutAttachment()
-        WebChecks.Mms(strBase & "MmsMm7.aspx", False, "ctlURL", "http://127.0.0.1:8080/mm7")
+        WebChecks.Mms(strBase & "MmsMm7.aspx", strSite, False, "ctlURL", "http://127.0.0.1:8080/mm7")
     End Sub
 
     <Fact>
