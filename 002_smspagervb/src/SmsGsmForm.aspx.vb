@@ -107,8 +107,7 @@ Public Class SmsGsmForm
         objGsmProtocol.Clear()
 
         ' Set Device
-        ' An empty device list gives no device, which the control reports
-        objGsmProtocol.Device = ctlDevices.SelectedValue
+        objGsmProtocol.Device = ctlDevices.SelectedItem.ToString
 
         ' Set Speed
         If ctlDeviceSpeed.SelectedIndex = 0 Then

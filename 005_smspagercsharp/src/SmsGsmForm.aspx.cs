@@ -109,8 +109,7 @@ namespace smspagercsharp
 			objSmsMessage.Data = ctlMSG.Text;
 			objSmsMessage.Format = (ctlUnicode.Checked == true ? objConstants.asMESSAGEFORMAT_UNICODE : objConstants.asMESSAGEFORMAT_TEXT);
 
-			// An empty device list gives no device, which the control reports
-			objGsmProtocol.Device = ctlDevices.SelectedValue;
+			objGsmProtocol.Device = ctlDevices.SelectedItem.ToString();
 			if(ctlDeviceSpeed.SelectedIndex == 0)
 			{
 				objGsmProtocol.DeviceSpeed = 0;
