@@ -41,11 +41,11 @@ namespace Demo
         internal TextBox ctlLogFile;
         internal TextBox ctlResult;
         internal TextBox ctlLastResponse;
-        internal Button cltSend;
+        internal Button ctlSend;
         internal TextBox ctlMessageText;
         internal TextBox ctlMessageSender;
         internal TextBox ctlMessageRecipient;
-        internal Button ctlSaveproviderConfig;
+        internal Button ctlSaveProviderConfig;
         internal Button ctlLoadProviderConfig;
         internal ComboBox ctlProviderProtocol;
         internal TextBox ctlProviderPassword;
@@ -54,7 +54,6 @@ namespace Demo
         internal ComboBox ctlDevices;
         internal ComboBox ctlDeviceFormat;
 
-        // Methods
         public SmsDialupForm()
         {
             this.InitializeComponent();
@@ -63,7 +62,7 @@ namespace Demo
             this.objConstants = new SmsConstantsClass();
         }
 
-        private void cltSend_Click(object sender, EventArgs e)
+        private void ctlSend_Click(object sender, EventArgs e)
         {
             this.objSmsMessage.Clear();
             this.objSmsMessage.Sender = this.ctlMessageSender.Text;
@@ -94,8 +93,8 @@ namespace Demo
             // covers that span.
             Cursor.Current = Cursors.WaitCursor;
             // Send takes the message by ref as object, hence the local of type object.
-            object obj2 = this.objSmsMessage;
-            this.objDialupProtocol.Send(ref obj2);
+            object objMessage = this.objSmsMessage;
+            this.objDialupProtocol.Send(ref objMessage);
             this.UpdateResult(this.objDialupProtocol.LastError, this.objDialupProtocol.ProviderResponse);
             Cursor.Current = Cursors.Default;
         }
@@ -120,7 +119,7 @@ namespace Demo
             }
         }
 
-        private void ctlSaveproviderConfig_Click(object sender, EventArgs e)
+        private void ctlSaveProviderConfig_Click(object sender, EventArgs e)
         {
             SaveFileDialog dialog = new SaveFileDialog();
             this.objDialupProtocol.Clear();
@@ -175,11 +174,11 @@ namespace Demo
         {
             int num;
             this.ctlDevices.Items.Clear();
-            int num2 = this.objDialupProtocol.GetDeviceCount();
-            for (num = 0; num <= (num2 - 1); num++)
+            int numDevices = this.objDialupProtocol.GetDeviceCount();
+            for (num = 0; num <= (numDevices - 1); num++)
             {
-                string newValue = this.objDialupProtocol.GetDevice(num);
-                this.ctlDevices.Items.Add(newValue);
+                string strDevice = this.objDialupProtocol.GetDevice(num);
+                this.ctlDevices.Items.Add(strDevice);
             }
             this.ctlDevices.Items.Add("COM1");
             this.ctlDevices.Items.Add("COM2");
@@ -228,9 +227,9 @@ namespace Demo
             // Reads InstallRoot from this HKLM key, opened read-only; without the key or the value
             // the folder is empty.
             RegistryKey key = Registry.LocalMachine.OpenSubKey(@"Software\BradeNor\SMS and MMS Toolkit", false);
-            string str = Convert.ToString(key?.GetValue("InstallRoot"));
+            string strInstallRoot = Convert.ToString(key?.GetValue("InstallRoot"));
             key?.Close();
-            return str;
+            return strInstallRoot;
         }
 
         private void InitializeComponent()
@@ -245,14 +244,14 @@ namespace Demo
             this.ctlResult = new TextBox();
             this.GroupBox3 = new GroupBox();
             this.ctlMessageSender = new TextBox();
-            this.cltSend = new Button();
+            this.ctlSend = new Button();
             this.Label8 = new Label();
             this.Label9 = new Label();
             this.ctlMessageText = new TextBox();
             this.Label11 = new Label();
             this.ctlMessageRecipient = new TextBox();
             this.GroupBox2 = new GroupBox();
-            this.ctlSaveproviderConfig = new Button();
+            this.ctlSaveProviderConfig = new Button();
             this.ctlLoadProviderConfig = new Button();
             this.ctlProviderProtocol = new ComboBox();
             this.Label7 = new Label();
@@ -283,100 +282,100 @@ namespace Demo
             this.GroupBox4.Controls.Add(this.ctlResult);
             this.GroupBox4.Location = new Point(8, 360);
             this.GroupBox4.Name = "GroupBox4";
-            this.GroupBox4.Size = new Size(640, 0x80);
+            this.GroupBox4.Size = new Size(640, 128);
             this.GroupBox4.TabIndex = 3;
             this.GroupBox4.TabStop = false;
             this.GroupBox4.Text = "Results && Logging";
-            this.ctlView.Location = new Point(0x220, 0x5c);
+            this.ctlView.Location = new Point(544, 92);
             this.ctlView.Name = "ctlView";
-            this.ctlView.Size = new Size(0x54, 0x17);
+            this.ctlView.Size = new Size(84, 23);
             this.ctlView.TabIndex = 6;
             this.ctlView.Text = "&View...";
             this.ctlView.Click += new EventHandler(this.ctlView_Click);
-            this.Label13.Location = new Point(0x10, 0x60);
+            this.Label13.Location = new Point(16, 96);
             this.Label13.Name = "Label13";
-            this.Label13.Size = new Size(0x34, 0x10);
+            this.Label13.Size = new Size(52, 16);
             this.Label13.TabIndex = 4;
             this.Label13.Text = "&Log file:";
-            this.ctlLogFile.Location = new Point(120, 0x5c);
+            this.ctlLogFile.Location = new Point(120, 92);
             this.ctlLogFile.Name = "ctlLogFile";
-            this.ctlLogFile.Size = new Size(0x19c, 0x14);
+            this.ctlLogFile.Size = new Size(412, 20);
             this.ctlLogFile.TabIndex = 5;
             this.ctlLogFile.Text = "";
-            this.Label10.Location = new Point(0x10, 0x34);
+            this.Label10.Location = new Point(16, 52);
             this.Label10.Name = "Label10";
-            this.Label10.Size = new Size(0x68, 0x10);
+            this.Label10.Size = new Size(104, 16);
             this.Label10.TabIndex = 2;
             this.Label10.Text = "Pro&vider Response:";
-            this.ctlLastResponse.Location = new Point(120, 0x30);
+            this.ctlLastResponse.Location = new Point(120, 48);
             this.ctlLastResponse.Multiline = true;
             this.ctlLastResponse.Name = "ctlLastResponse";
             this.ctlLastResponse.ReadOnly = true;
-            this.ctlLastResponse.Size = new Size(0x19c, 40);
+            this.ctlLastResponse.Size = new Size(412, 40);
             this.ctlLastResponse.TabIndex = 3;
             this.ctlLastResponse.Text = "";
-            this.Label12.Location = new Point(0x10, 0x1c);
+            this.Label12.Location = new Point(16, 28);
             this.Label12.Name = "Label12";
-            this.Label12.Size = new Size(80, 0x10);
+            this.Label12.Size = new Size(80, 16);
             this.Label12.TabIndex = 0;
             this.Label12.Text = "&Result:";
-            this.ctlResult.Location = new Point(120, 0x18);
+            this.ctlResult.Location = new Point(120, 24);
             this.ctlResult.Name = "ctlResult";
             this.ctlResult.ReadOnly = true;
-            this.ctlResult.Size = new Size(0x110, 0x14);
+            this.ctlResult.Size = new Size(272, 20);
             this.ctlResult.TabIndex = 1;
             this.ctlResult.Text = "";
             this.GroupBox3.Controls.Add(this.ctlMessageSender);
-            this.GroupBox3.Controls.Add(this.cltSend);
+            this.GroupBox3.Controls.Add(this.ctlSend);
             this.GroupBox3.Controls.Add(this.Label8);
             this.GroupBox3.Controls.Add(this.Label9);
             this.GroupBox3.Controls.Add(this.ctlMessageText);
             this.GroupBox3.Controls.Add(this.Label11);
             this.GroupBox3.Controls.Add(this.ctlMessageRecipient);
-            this.GroupBox3.Location = new Point(8, 0xcc);
+            this.GroupBox3.Location = new Point(8, 204);
             this.GroupBox3.Name = "GroupBox3";
-            this.GroupBox3.Size = new Size(640, 0x98);
+            this.GroupBox3.Size = new Size(640, 152);
             this.GroupBox3.TabIndex = 2;
             this.GroupBox3.TabStop = false;
             this.GroupBox3.Text = "Message";
-            this.ctlMessageSender.Location = new Point(120, 0x2c);
+            this.ctlMessageSender.Location = new Point(120, 44);
             this.ctlMessageSender.Name = "ctlMessageSender";
-            this.ctlMessageSender.Size = new Size(0x110, 0x14);
+            this.ctlMessageSender.Size = new Size(272, 20);
             this.ctlMessageSender.TabIndex = 3;
             this.ctlMessageSender.Text = "";
-            this.cltSend.Location = new Point(120, 120);
-            this.cltSend.Name = "cltSend";
-            this.cltSend.Size = new Size(0x84, 0x17);
-            this.cltSend.TabIndex = 5;
-            this.cltSend.Text = "Send Messag&e";
-            this.cltSend.Click += new EventHandler(this.cltSend_Click);
-            this.Label8.Location = new Point(0x10, 0x30);
+            this.ctlSend.Location = new Point(120, 120);
+            this.ctlSend.Name = "ctlSend";
+            this.ctlSend.Size = new Size(132, 23);
+            this.ctlSend.TabIndex = 5;
+            this.ctlSend.Text = "Send Messag&e";
+            this.ctlSend.Click += new EventHandler(this.ctlSend_Click);
+            this.Label8.Location = new Point(16, 48);
             this.Label8.Name = "Label8";
-            this.Label8.Size = new Size(0x68, 0x10);
+            this.Label8.Size = new Size(104, 16);
             this.Label8.TabIndex = 2;
             this.Label8.Text = "Messa&ge Sender:";
-            this.Label9.Location = new Point(0x10, 0x48);
+            this.Label9.Location = new Point(16, 72);
             this.Label9.Name = "Label9";
-            this.Label9.Size = new Size(0x68, 0x10);
+            this.Label9.Size = new Size(104, 16);
             this.Label9.TabIndex = 4;
             this.Label9.Text = "Message Te&xt:";
-            this.ctlMessageText.Location = new Point(120, 0x44);
+            this.ctlMessageText.Location = new Point(120, 68);
             this.ctlMessageText.Multiline = true;
             this.ctlMessageText.Name = "ctlMessageText";
-            this.ctlMessageText.Size = new Size(0x1fc, 0x2c);
+            this.ctlMessageText.Size = new Size(508, 44);
             this.ctlMessageText.TabIndex = 4;
             this.ctlMessageText.Text = "";
-            this.Label11.Location = new Point(0x10, 0x18);
+            this.Label11.Location = new Point(16, 24);
             this.Label11.Name = "Label11";
-            this.Label11.Size = new Size(0x68, 0x10);
+            this.Label11.Size = new Size(104, 16);
             this.Label11.TabIndex = 0;
             this.Label11.Text = "&Message Recipient:";
             this.ctlMessageRecipient.Location = new Point(120, 20);
             this.ctlMessageRecipient.Name = "ctlMessageRecipient";
-            this.ctlMessageRecipient.Size = new Size(0x110, 0x14);
+            this.ctlMessageRecipient.Size = new Size(272, 20);
             this.ctlMessageRecipient.TabIndex = 1;
             this.ctlMessageRecipient.Text = "";
-            this.GroupBox2.Controls.Add(this.ctlSaveproviderConfig);
+            this.GroupBox2.Controls.Add(this.ctlSaveProviderConfig);
             this.GroupBox2.Controls.Add(this.ctlLoadProviderConfig);
             this.GroupBox2.Controls.Add(this.ctlProviderProtocol);
             this.GroupBox2.Controls.Add(this.Label7);
@@ -386,63 +385,63 @@ namespace Demo
             this.GroupBox2.Controls.Add(this.ctlUrlTapUcpProviders);
             this.GroupBox2.Controls.Add(this.Label4);
             this.GroupBox2.Controls.Add(this.ctlProviderDialString);
-            this.GroupBox2.Location = new Point(8, 0x48);
+            this.GroupBox2.Location = new Point(8, 72);
             this.GroupBox2.Name = "GroupBox2";
-            this.GroupBox2.Size = new Size(640, 0x80);
+            this.GroupBox2.Size = new Size(640, 128);
             this.GroupBox2.TabIndex = 1;
             this.GroupBox2.TabStop = false;
             this.GroupBox2.Text = "TAP / UCP";
-            this.ctlSaveproviderConfig.Location = new Point(260, 0x60);
-            this.ctlSaveproviderConfig.Name = "ctlSaveproviderConfig";
-            this.ctlSaveproviderConfig.Size = new Size(0x84, 0x17);
-            this.ctlSaveproviderConfig.TabIndex = 7;
-            this.ctlSaveproviderConfig.Text = "S&ave Provider Config...";
-            this.ctlSaveproviderConfig.Click += new EventHandler(this.ctlSaveproviderConfig_Click);
-            this.ctlLoadProviderConfig.Location = new Point(120, 0x60);
+            this.ctlSaveProviderConfig.Location = new Point(260, 96);
+            this.ctlSaveProviderConfig.Name = "ctlSaveProviderConfig";
+            this.ctlSaveProviderConfig.Size = new Size(132, 23);
+            this.ctlSaveProviderConfig.TabIndex = 7;
+            this.ctlSaveProviderConfig.Text = "S&ave Provider Config...";
+            this.ctlSaveProviderConfig.Click += new EventHandler(this.ctlSaveProviderConfig_Click);
+            this.ctlLoadProviderConfig.Location = new Point(120, 96);
             this.ctlLoadProviderConfig.Name = "ctlLoadProviderConfig";
-            this.ctlLoadProviderConfig.Size = new Size(0x84, 0x17);
+            this.ctlLoadProviderConfig.Size = new Size(132, 23);
             this.ctlLoadProviderConfig.TabIndex = 6;
             this.ctlLoadProviderConfig.Text = "Loa&d Provider Config...";
             this.ctlLoadProviderConfig.Click += new EventHandler(this.ctlLoadProviderConfig_Click);
-            this.ctlProviderProtocol.Location = new Point(120, 0x2c);
+            this.ctlProviderProtocol.Location = new Point(120, 44);
             this.ctlProviderProtocol.Name = "ctlProviderProtocol";
-            this.ctlProviderProtocol.Size = new Size(0x110, 0x15);
+            this.ctlProviderProtocol.Size = new Size(272, 21);
             this.ctlProviderProtocol.TabIndex = 3;
-            this.Label7.Location = new Point(0x10, 0x30);
+            this.Label7.Location = new Point(16, 48);
             this.Label7.Name = "Label7";
-            this.Label7.Size = new Size(0x68, 0x10);
+            this.Label7.Size = new Size(104, 16);
             this.Label7.TabIndex = 2;
             this.Label7.Text = "Provider Pr&otocol:";
-            this.Label6.Location = new Point(0x10, 0x48);
+            this.Label6.Location = new Point(16, 72);
             this.Label6.Name = "Label6";
-            this.Label6.Size = new Size(0x68, 0x10);
+            this.Label6.Size = new Size(104, 16);
             this.Label6.TabIndex = 4;
             this.Label6.Text = "Provider Pass&word:";
-            this.ctlProviderPassword.Location = new Point(120, 0x44);
+            this.ctlProviderPassword.Location = new Point(120, 68);
             this.ctlProviderPassword.Name = "ctlProviderPassword";
-            this.ctlProviderPassword.Size = new Size(0x110, 0x14);
+            this.ctlProviderPassword.Size = new Size(272, 20);
             this.ctlProviderPassword.TabIndex = 5;
             this.ctlProviderPassword.Text = "";
-            this.Label5.Location = new Point(0x1c8, 0x18);
+            this.Label5.Location = new Point(456, 24);
             this.Label5.Name = "Label5";
-            this.Label5.Size = new Size(0xa8, 0x10);
+            this.Label5.Size = new Size(168, 16);
             this.Label5.TabIndex = 3;
             this.Label5.Text = "for a list of TAP / UCP providers.";
-            this.ctlUrlTapUcpProviders.Location = new Point(0x194, 0x18);
+            this.ctlUrlTapUcpProviders.Location = new Point(404, 24);
             this.ctlUrlTapUcpProviders.Name = "ctlUrlTapUcpProviders";
-            this.ctlUrlTapUcpProviders.Size = new Size(0x3c, 0x10);
+            this.ctlUrlTapUcpProviders.Size = new Size(60, 16);
             this.ctlUrlTapUcpProviders.TabIndex = 2;
             this.ctlUrlTapUcpProviders.TabStop = true;
             this.ctlUrlTapUcpProviders.Text = "Click here";
-            this.ctlUrlTapUcpProviders.LinkClicked += new LinkLabelLinkClickedEventHandler(this.LinkLabel1_LinkClicked);
-            this.Label4.Location = new Point(0x10, 0x18);
+            this.ctlUrlTapUcpProviders.LinkClicked += new LinkLabelLinkClickedEventHandler(this.ctlUrlTapUcpProviders_LinkClicked);
+            this.Label4.Location = new Point(16, 24);
             this.Label4.Name = "Label4";
-            this.Label4.Size = new Size(100, 0x10);
+            this.Label4.Size = new Size(100, 16);
             this.Label4.TabIndex = 0;
             this.Label4.Text = "Provider D&ialstring:";
             this.ctlProviderDialString.Location = new Point(120, 20);
             this.ctlProviderDialString.Name = "ctlProviderDialString";
-            this.ctlProviderDialString.Size = new Size(0x110, 0x14);
+            this.ctlProviderDialString.Size = new Size(272, 20);
             this.ctlProviderDialString.TabIndex = 1;
             this.ctlProviderDialString.Text = "";
             this.GroupBox1.Controls.Add(this.Label3);
@@ -453,40 +452,40 @@ namespace Demo
             this.GroupBox1.Controls.Add(this.ctlDeviceFormat);
             this.GroupBox1.Location = new Point(8, 8);
             this.GroupBox1.Name = "GroupBox1";
-            this.GroupBox1.Size = new Size(640, 0x38);
+            this.GroupBox1.Size = new Size(640, 56);
             this.GroupBox1.TabIndex = 0;
             this.GroupBox1.TabStop = false;
             this.GroupBox1.Text = "Device";
-            this.Label3.Location = new Point(0x1d8, 0x18);
+            this.Label3.Location = new Point(472, 24);
             this.Label3.Name = "Label3";
-            this.Label3.Size = new Size(40, 0x10);
+            this.Label3.Size = new Size(40, 16);
             this.Label3.TabIndex = 4;
             this.Label3.Text = "&Speed:";
-            this.ctlDeviceSpeed.Location = new Point(0x208, 20);
+            this.ctlDeviceSpeed.Location = new Point(520, 20);
             this.ctlDeviceSpeed.Name = "ctlDeviceSpeed";
-            this.ctlDeviceSpeed.Size = new Size(0x6c, 0x15);
+            this.ctlDeviceSpeed.Size = new Size(108, 21);
             this.ctlDeviceSpeed.TabIndex = 5;
-            this.Label2.Location = new Point(320, 0x18);
+            this.Label2.Location = new Point(320, 24);
             this.Label2.Name = "Label2";
-            this.Label2.Size = new Size(0x2c, 12);
+            this.Label2.Size = new Size(44, 12);
             this.Label2.TabIndex = 2;
             this.Label2.Text = "&Format:";
-            this.Label1.Location = new Point(0x10, 0x18);
+            this.Label1.Location = new Point(16, 24);
             this.Label1.Name = "Label1";
-            this.Label1.Size = new Size(0x30, 12);
+            this.Label1.Size = new Size(48, 12);
             this.Label1.TabIndex = 0;
             this.Label1.Text = "&Device:";
             this.ctlDevices.Location = new Point(120, 20);
             this.ctlDevices.Name = "ctlDevices";
-            this.ctlDevices.Size = new Size(180, 0x15);
+            this.ctlDevices.Size = new Size(180, 21);
             this.ctlDevices.TabIndex = 1;
             this.ctlDevices.SelectionChangeCommitted += new EventHandler(this.ctlDevices_SelectionChangeCommitted);
-            this.ctlDeviceFormat.Location = new Point(0x16c, 20);
+            this.ctlDeviceFormat.Location = new Point(364, 20);
             this.ctlDeviceFormat.Name = "ctlDeviceFormat";
-            this.ctlDeviceFormat.Size = new Size(100, 0x15);
+            this.ctlDeviceFormat.Size = new Size(100, 21);
             this.ctlDeviceFormat.TabIndex = 3;
             this.AutoScaleBaseSize = new Size(5, 13);
-            base.ClientSize = new Size(660, 0x1f3);
+            base.ClientSize = new Size(660, 499);
             base.Controls.Add(this.GroupBox4);
             base.Controls.Add(this.GroupBox3);
             base.Controls.Add(this.GroupBox2);
@@ -503,7 +502,7 @@ namespace Demo
             base.ResumeLayout(false);
         }
 
-        private void LinkLabel1_LinkClicked(object sender, LinkLabelLinkClickedEventArgs e)
+        private void ctlUrlTapUcpProviders_LinkClicked(object sender, LinkLabelLinkClickedEventArgs e)
         {
             Process.Start("http://www.smstoolkit.example/xmstoolkit/smsclist/");
         }
@@ -539,11 +538,11 @@ namespace Demo
 
         private void UpdateControls()
         {
-            string str = this.ctlDevices.SelectedItem.ToString();
+            string strDevice = this.ctlDevices.SelectedItem.ToString();
             // Case-insensitive match on the first three characters, so "com3" and "COM3" both
             // enable speed and format. Other devices disable them, but their current values are
             // still sent.
-            if (string.Compare(str, 0, "COM", 0, 3, true) == 0)
+            if (string.Compare(strDevice, 0, "COM", 0, 3, true) == 0)
             {
                 this.ctlDeviceSpeed.Enabled = true;
                 this.ctlDeviceFormat.Enabled = true;

@@ -41,7 +41,7 @@ namespace CsTests
             Ui.Test(new SmsDialupForm(), f =>
             {
                 Ui.Invoke(() => { f.ctlProviderDialString.Text = "0201234567"; f.ctlProviderPassword.Text = "pw"; f.ctlProviderProtocol.SelectedIndex = 1; f.ctlDeviceSpeed.SelectedIndex = 4; });
-                Ui.ChooseFile(() => f.ctlSaveproviderConfig.PerformClick(), strFile);
+                Ui.ChooseFile(() => f.ctlSaveProviderConfig.PerformClick(), strFile);
                 Assert.Equal("0: Success", f.ctlResult.Text);
                 Ui.Invoke(() => { f.ctlProviderDialString.Text = f.ctlProviderPassword.Text = ""; f.ctlProviderProtocol.SelectedIndex = f.ctlDeviceSpeed.SelectedIndex = 0; });
                 Ui.ChooseFile(() => f.ctlLoadProviderConfig.PerformClick(), strFile);
@@ -62,7 +62,7 @@ namespace CsTests
                     Ui.Invoke(() => { f.ctlDevices.SelectedIndex = f.ctlDeviceSpeed.SelectedIndex = -1; f.ctlDevices.Text = "COM9"; });
                     Assert.Equal("0: Success", Send(f, 0, "0612345678"));
                     Assert.True(Directory.Exists(Repo.PathOf("stubs/Devices/COM9")));
-                    Ui.ChooseFile(() => f.ctlSaveproviderConfig.PerformClick(), strFile);
+                    Ui.ChooseFile(() => f.ctlSaveProviderConfig.PerformClick(), strFile);
                     Assert.Equal("0: Success", f.ctlResult.Text);
                 });
             }
@@ -77,7 +77,7 @@ namespace CsTests
         private static string Send(SmsDialupForm f, int numProtocol, string strRecipient)
         {
             Ui.Invoke(() => { f.ctlProviderProtocol.SelectedIndex = numProtocol; f.ctlMessageRecipient.Text = strRecipient; });
-            Ui.Click(f.cltSend);
+            Ui.Click(f.ctlSend);
             return f.ctlResult.Text;
         }
     }
