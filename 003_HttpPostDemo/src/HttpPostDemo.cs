@@ -48,33 +48,32 @@ namespace HttpPostDemo
             objHttpProtocol.Send(ref arg);
             // LastError holds the result code of Send; zero means no error, matching the check
             // after ProviderLoadConfig.
-            string[] textArray1 = new string[] { "Send, result: ", Convert.ToString(objHttpProtocol.LastError), " (", objHttpProtocol.GetErrorDescription(objHttpProtocol.LastError), ")" };
-            Console.WriteLine(string.Concat(textArray1));
+            Console.WriteLine("Send, result: " + Convert.ToString(objHttpProtocol.LastError) + " (" + objHttpProtocol.GetErrorDescription(objHttpProtocol.LastError) + ")");
             Console.WriteLine("Response from provider: " + objHttpProtocol.ProviderResponse);
             Console.WriteLine("Ready.");
             // Waits 3000 ms so the output stays readable before the console window closes.
-            Thread.Sleep(0xbb8);
+            Thread.Sleep(3000);
         }
 
         private static string ReadRecipient()
         {
-            string str;
-            string str2 = "";
+            string strInput;
+            string strRecipient = "";
             Console.WriteLine("Enter recipient (must start with a '+') : ");
             // Loops until the input has at least two characters and starts with '+', so "+" alone
             // or a number without the prefix is asked again.
-            while (str2 == "")
+            while (strRecipient == "")
             {
                 Console.Write("  > ");
-                str = Console.ReadLine();
+                strInput = Console.ReadLine();
                 // ReadLine returns null at end of input, which would make the Length check throw.
-                if ((str.Length > 1) && (str[0] == '+'))
+                if ((strInput.Length > 1) && (strInput[0] == '+'))
                 {
-                    str2 = str;
+                    strRecipient = strInput;
                 }
             }
-            Console.WriteLine("  Recipient: " + str2 + "\r\n");
-            return str2;
+            Console.WriteLine("  Recipient: " + strRecipient + "\r\n");
+            return strRecipient;
         }
 
         private static void ReadHttpProvider(AXmsCtrl.SmsProtocolHttp objHttpProtocol, ref string strProviderHost, ref int numProviderPort, ref string strURLText, ref string strURLBinary, ref string strURLUnicode, ref string strMatchError, ref string strMatchSuccess)
@@ -92,9 +91,9 @@ namespace HttpPostDemo
             {
                 Console.WriteLine("Enter port: ");
                 Console.Write("  > ");
-                string s = Console.ReadLine();
+                string strPort = Console.ReadLine();
                 // int.Parse throws on empty or non-numeric input, which ends the program.
-                numProviderPort = int.Parse(s);
+                numProviderPort = int.Parse(strPort);
                 Console.WriteLine("Enter URL template for text SMS messages: ");
                 Console.Write("  > ");
                 strURLText = Console.ReadLine();
@@ -151,9 +150,9 @@ namespace HttpPostDemo
         private static string GetProvidersDirectory()
         {
             RegistryKey key = Registry.LocalMachine.OpenSubKey(@"Software\BradeNor\SMS and MMS Toolkit", false);
-            string str = key.GetValue("InstallRoot").ToString();
+            string strInstallRoot = key.GetValue("InstallRoot").ToString();
             key.Close();
-            return str;
+            return strInstallRoot;
         }
     }
 }

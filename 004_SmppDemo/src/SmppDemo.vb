@@ -99,7 +99,7 @@ Private Sub ReadSmppProvider(ByVal objSmppProtocol As Object, _
     ' An empty line selects the settings file instead of asking for port and login.
     If (strServer = "") Then
       LoadProviderConfigFromFile(objSmppProtocol, _
-      GetProvidersDirectory() & "\\Providers\\Sms\\Smpp\\" & "bradenor.smpp", _
+      GetProvidersDirectory() & "\Providers\Sms\Smpp\" & "bradenor.smpp", _
                                  strServer, _
                                  numPort, _
                                  strSystemID, _
@@ -107,11 +107,11 @@ Private Sub ReadSmppProvider(ByVal objSmppProtocol As Object, _
     Else
       Console.WriteLine("Enter port. Type <ENTER> to use default port 2775: ")
       Console.Write("  > ")
-      Dim _port As String = Console.ReadLine()
-      If _port = "" Then
+      Dim strPort As String = Console.ReadLine()
+      If strPort = "" Then
         numPort = 2775
       Else
-        numPort = Int32.Parse(_port)
+        numPort = Int32.Parse(strPort)
       End If
       Console.WriteLine("Enter SystemID (account ID to login to the provider): ")
       Console.Write("  > ")
