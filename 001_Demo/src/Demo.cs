@@ -201,7 +201,7 @@ namespace Demo
 			this.ctlUrlSmsToolkit.TabIndex = 20;
 			this.ctlUrlSmsToolkit.TabStop = true;
 			this.ctlUrlSmsToolkit.Text = "ActiveXperts SMS and MMS Toolkit";
-			this.ctlUrlSmsToolkit.LinkClicked += new System.Windows.Forms.LinkLabelLinkClickedEventHandler(this.LinkLabel1_LinkClicked);
+			this.ctlUrlSmsToolkit.LinkClicked += new System.Windows.Forms.LinkLabelLinkClickedEventHandler(this.ctlUrlSmsToolkit_LinkClicked);
 			// 
 			// Label6
 			// 
@@ -500,7 +500,7 @@ namespace Demo
 			objLicensingForm.ShowDialog();
 		}
 
-		private void LinkLabel1_LinkClicked(object sender, System.Windows.Forms.LinkLabelLinkClickedEventArgs e)
+		private void ctlUrlSmsToolkit_LinkClicked(object sender, System.Windows.Forms.LinkLabelLinkClickedEventArgs e)
 		{
 			// On .NET Framework, Process.Start goes through the shell by default, so a URL opens
 			// in the default browser.

@@ -68,15 +68,15 @@ Public Class DemoForm
         objGsmForm.ShowDialog()
     End Sub
 
-    Private Sub ctlSmpp_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctlSmpp.Click
+    Private Sub ctlSmpp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctlSmpp.Click
         objSmppForm.ShowDialog()
     End Sub
 
-    Private Sub ctlHttp_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctlHttp.Click
+    Private Sub ctlHttp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctlHttp.Click
         objHttpForm.ShowDialog()
     End Sub
 
-    Private Sub ctlDialup_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctlDialup.Click
+    Private Sub ctlDialup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctlDialup.Click
         objDialupForm.ShowDialog()
     End Sub
 
@@ -92,11 +92,11 @@ Public Class DemoForm
         objMm7Form.ShowDialog()
     End Sub
 
-    Private Sub ctlSnpp_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctlSnpp.Click
+    Private Sub ctlSnpp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctlSnpp.Click
         objSnppForm.ShowDialog()
     End Sub
 
-    Private Sub ctlLicensing_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctlLicensing.Click
+    Private Sub ctlLicensing_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctlLicensing.Click
         objLicensingForm.ShowDialog()
     End Sub
 

@@ -509,8 +509,8 @@ namespace Demo
         {
             ctlDevices.Items.Clear();
 
-            int numResult = objGsmProtocol.GetDeviceCount();
-            for (int i=0; i < numResult; i++)
+            int numDevices = objGsmProtocol.GetDeviceCount();
+            for (int i=0; i < numDevices; i++)
             {
                 string strDevice = objGsmProtocol.GetDevice(i);
                 ctlDevices.Items.Add(strDevice);

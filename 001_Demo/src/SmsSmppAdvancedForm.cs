@@ -9,7 +9,7 @@ namespace Demo
     {
         internal Button btnCancel;
         internal Button btnOK;
-        internal GroupBox Label8;
+        internal GroupBox GroupBox1;
         internal Label Label4;
         internal Label Label3;
         internal Label Label2;
@@ -90,7 +90,7 @@ namespace Demo
         private void InitializeComponent() {
             this.btnCancel = new System.Windows.Forms.Button();
             this.btnOK = new System.Windows.Forms.Button();
-            this.Label8 = new System.Windows.Forms.GroupBox();
+            this.GroupBox1 = new System.Windows.Forms.GroupBox();
             this.Label4 = new System.Windows.Forms.Label();
             this.Label3 = new System.Windows.Forms.Label();
             this.Label2 = new System.Windows.Forms.Label();
@@ -118,7 +118,7 @@ namespace Demo
             this.Label6 = new System.Windows.Forms.Label();
             this.Label5 = new System.Windows.Forms.Label();
             this.Label1 = new System.Windows.Forms.Label();
-            this.Label8.SuspendLayout();
+            this.GroupBox1.SuspendLayout();
             this.SuspendLayout();
             // 
             // btnCancel
@@ -139,9 +139,9 @@ namespace Demo
             this.btnOK.Text = "OK";
             this.btnOK.Click += new System.EventHandler(this.btnOK_Click);
             // 
-            // Label8
+            // GroupBox1
             // 
-            this.Label8.Controls.AddRange(new System.Windows.Forms.Control[] {
+            this.GroupBox1.Controls.AddRange(new System.Windows.Forms.Control[] {
                                                                                  this.Label4,
                                                                                  this.Label3,
                                                                                  this.Label2,
@@ -169,12 +169,12 @@ namespace Demo
                                                                                  this.Label6,
                                                                                  this.Label5,
                                                                                  this.Label1});
-            this.Label8.Location = new System.Drawing.Point(8, 8);
-            this.Label8.Name = "Label8";
-            this.Label8.Size = new System.Drawing.Size(408, 324);
-            this.Label8.TabIndex = 0;
-            this.Label8.TabStop = false;
-            this.Label8.Text = "Advanced SMPP Settings";
+            this.GroupBox1.Location = new System.Drawing.Point(8, 8);
+            this.GroupBox1.Name = "GroupBox1";
+            this.GroupBox1.Size = new System.Drawing.Size(408, 324);
+            this.GroupBox1.TabIndex = 0;
+            this.GroupBox1.TabStop = false;
+            this.GroupBox1.Text = "Advanced SMPP Settings";
             // 
             // Label4
             // 
@@ -389,13 +389,13 @@ namespace Demo
             this.Controls.AddRange(new System.Windows.Forms.Control[] {
                                                                           this.btnCancel,
                                                                           this.btnOK,
-                                                                          this.Label8});
+                                                                          this.GroupBox1});
             this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog;
             this.MaximizeBox = false;
             this.Name = "SmsSmppAdvancedForm";
             this.Text = "SMPP - Advanced Provider Settings";
             this.Load += new System.EventHandler(this.SmppAdvancedForm_Load);
-            this.Label8.ResumeLayout(false);
+            this.GroupBox1.ResumeLayout(false);
             this.ResumeLayout(false);
         }
         #endregion

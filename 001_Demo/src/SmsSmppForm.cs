@@ -6,7 +6,7 @@ using System.Windows.Forms;
 namespace Demo
 {
 	/// <summary>
-	/// Main demo window. It keeps one SMPP protocol object and one reusable message object for the
+	/// SMPP dialog. It keeps one SMPP protocol object and one reusable message object for the
 	/// form's lifetime.
 	/// </summary>
 	public class SmsSmppForm : System.Windows.Forms.Form
@@ -24,7 +24,7 @@ namespace Demo
 		internal System.Windows.Forms.TextBox ctlLogFile;
 		internal System.Windows.Forms.TextBox ctlResult;
 		internal System.Windows.Forms.Label Label10;
-		internal System.Windows.Forms.GroupBox Label6;
+		internal System.Windows.Forms.GroupBox GroupBox6;
 		internal System.Windows.Forms.Button ctlAdvancedProviderSettings;
 		internal System.Windows.Forms.Button ctlSaveProviderConfig;
 		private System.ComponentModel.IContainer components;
@@ -127,7 +127,7 @@ namespace Demo
 			this.ctlLogFile = new System.Windows.Forms.TextBox();
 			this.ctlResult = new System.Windows.Forms.TextBox();
 			this.Label10 = new System.Windows.Forms.Label();
-			this.Label6 = new System.Windows.Forms.GroupBox();
+			this.GroupBox6 = new System.Windows.Forms.GroupBox();
 			this.ctlAdvancedProviderSettings = new System.Windows.Forms.Button();
 			this.ctlSaveProviderConfig = new System.Windows.Forms.Button();
 			this.ctlLoadProviderConfig = new System.Windows.Forms.Button();
@@ -161,7 +161,7 @@ namespace Demo
 			this.GroupBox5.SuspendLayout();
 			this.GroupBox3.SuspendLayout();
 			this.GroupBox4.SuspendLayout();
-			this.Label6.SuspendLayout();
+			this.GroupBox6.SuspendLayout();
 			this.GroupBox2.SuspendLayout();
 			this.SuspendLayout();
 			// 
@@ -281,32 +281,32 @@ namespace Demo
 			this.Label10.TabIndex = 0;
 			this.Label10.Text = "&Result:";
 			// 
-			// Label6
+			// GroupBox6
 			// 
-			this.Label6.Controls.Add(this.ctlAdvancedProviderSettings);
-			this.Label6.Controls.Add(this.ctlSaveProviderConfig);
-			this.Label6.Controls.Add(this.ctlLoadProviderConfig);
-			this.Label6.Controls.Add(this.ctlUrlSmppProviders);
-			this.Label6.Controls.Add(this.Label9);
-			this.Label6.Controls.Add(this.ctlDisconnect);
-			this.Label6.Controls.Add(this.ctlConnect);
-			this.Label6.Controls.Add(this.GroupBox1);
-			this.Label6.Controls.Add(this.ctlSystemMode);
-			this.Label6.Controls.Add(this.Label5);
-			this.Label6.Controls.Add(this.ctlServerPort);
-			this.Label6.Controls.Add(this.Label4);
-			this.Label6.Controls.Add(this.ctlSystemPassword);
-			this.Label6.Controls.Add(this.ctlSystemID);
-			this.Label6.Controls.Add(this.ctlServer);
-			this.Label6.Controls.Add(this.Label3);
-			this.Label6.Controls.Add(this.Label2);
-			this.Label6.Controls.Add(this.Label1);
-			this.Label6.Location = new System.Drawing.Point(8, 4);
-			this.Label6.Name = "Label6";
-			this.Label6.Size = new System.Drawing.Size(624, 156);
-			this.Label6.TabIndex = 0;
-			this.Label6.TabStop = false;
-			this.Label6.Text = "Connection";
+			this.GroupBox6.Controls.Add(this.ctlAdvancedProviderSettings);
+			this.GroupBox6.Controls.Add(this.ctlSaveProviderConfig);
+			this.GroupBox6.Controls.Add(this.ctlLoadProviderConfig);
+			this.GroupBox6.Controls.Add(this.ctlUrlSmppProviders);
+			this.GroupBox6.Controls.Add(this.Label9);
+			this.GroupBox6.Controls.Add(this.ctlDisconnect);
+			this.GroupBox6.Controls.Add(this.ctlConnect);
+			this.GroupBox6.Controls.Add(this.GroupBox1);
+			this.GroupBox6.Controls.Add(this.ctlSystemMode);
+			this.GroupBox6.Controls.Add(this.Label5);
+			this.GroupBox6.Controls.Add(this.ctlServerPort);
+			this.GroupBox6.Controls.Add(this.Label4);
+			this.GroupBox6.Controls.Add(this.ctlSystemPassword);
+			this.GroupBox6.Controls.Add(this.ctlSystemID);
+			this.GroupBox6.Controls.Add(this.ctlServer);
+			this.GroupBox6.Controls.Add(this.Label3);
+			this.GroupBox6.Controls.Add(this.Label2);
+			this.GroupBox6.Controls.Add(this.Label1);
+			this.GroupBox6.Location = new System.Drawing.Point(8, 4);
+			this.GroupBox6.Name = "GroupBox6";
+			this.GroupBox6.Size = new System.Drawing.Size(624, 156);
+			this.GroupBox6.TabIndex = 0;
+			this.GroupBox6.TabStop = false;
+			this.GroupBox6.Text = "Connection";
 			// 
 			// ctlAdvancedProviderSettings
 			// 
@@ -581,7 +581,7 @@ namespace Demo
 			this.ClientSize = new System.Drawing.Size(644, 691);
 			this.Controls.Add(this.GroupBox3);
 			this.Controls.Add(this.GroupBox4);
-			this.Controls.Add(this.Label6);
+			this.Controls.Add(this.GroupBox6);
 			this.Controls.Add(this.GroupBox2);
 			this.Controls.Add(this.GroupBox5);
 			this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog;
@@ -593,7 +593,7 @@ namespace Demo
 			this.GroupBox5.ResumeLayout(false);
 			this.GroupBox3.ResumeLayout(false);
 			this.GroupBox4.ResumeLayout(false);
-			this.Label6.ResumeLayout(false);
+			this.GroupBox6.ResumeLayout(false);
 			this.GroupBox2.ResumeLayout(false);
 			this.ResumeLayout(false);
 
