@@ -88,19 +88,19 @@ Public Class SmsGsmForm
     Private Sub ctlSendMessage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctlSendMessage.Click
 
         ' Clear the SMS message object
-        objSMSMessage.Clear()
+        objSmsMessage.Clear()
 
         ' Add recipient
-        objSMSMessage.Recipient = ctlRecipient.Text
+        objSmsMessage.Recipient = ctlRecipient.Text
 
         ' Add data
-        objSMSMessage.Data = ctlMSG.Text
+        objSmsMessage.Data = ctlMSG.Text
 
         ' Set format
         If ctlUnicode.Checked Then
-            objSMSMessage.Format = objConstants.asMESSAGEFORMAT_UNICODE
+            objSmsMessage.Format = objConstants.asMESSAGEFORMAT_UNICODE
         Else
-            objSMSMessage.Format = objConstants.asMESSAGEFORMAT_TEXT
+            objSmsMessage.Format = objConstants.asMESSAGEFORMAT_TEXT
         End If
 
         ' Clear the GSM protocol object

@@ -66,8 +66,8 @@ namespace smspagercsharp
 				nDevices = objMm1Protocol.GetDeviceCount();
 				for (int i=0; i < nDevices; i++)
 				{
-					string str = objMm1Protocol.GetDevice(i);
-					ctlDevices.Items.Add(str);
+					string strDevice = objMm1Protocol.GetDevice(i);
+					ctlDevices.Items.Add(strDevice);
 				}
 
 				/* Update the widgets with default values */

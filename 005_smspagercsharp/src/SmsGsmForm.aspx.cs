@@ -51,8 +51,8 @@ namespace smspagercsharp
 				nDevices = objGsmProtocol.GetDeviceCount();
 				for (int i=0; i < nDevices; i++)
 				{
-					string str = objGsmProtocol.GetDevice(i);
-					ctlDevices.Items.Add(str);
+					string strDevice = objGsmProtocol.GetDevice(i);
+					ctlDevices.Items.Add(strDevice);
 				}
 				ctlDevices.Items.Add("COM1");
 				ctlDevices.Items.Add("COM2");

@@ -37,7 +37,7 @@ namespace smspagercsharp
 		protected System.Web.UI.WebControls.Label Label5;
 		protected System.Web.UI.WebControls.Label Label8;
 		protected System.Web.UI.WebControls.TextBox ctlErrorResponse;
-		protected System.Web.UI.WebControls.TextBox ctllastResponse;
+		protected System.Web.UI.WebControls.TextBox ctlLastResponse;
 		protected System.Web.UI.WebControls.Label Label11;
 		protected System.Web.UI.WebControls.Label Label12;
 		protected System.Web.UI.WebControls.TextBox ctlSender;
@@ -106,10 +106,10 @@ namespace smspagercsharp
 
 		private void ctlSendMessage_Click(object sender, System.EventArgs e)
 		{
-			objSmsMessage.Sender		= ctlSender.Text.ToString();
+			objSmsMessage.Sender		= ctlSender.Text;
 			objSmsMessage.Format		= ctlUnicode.Checked ? objConstants.asMESSAGEFORMAT_UNICODE : objConstants.asMESSAGEFORMAT_TEXT;
-			objSmsMessage.Data			= ctlMSG.Text.ToString();
-			objSmsMessage.Recipient 	= ctlRecipient.Text.ToString();
+			objSmsMessage.Data			= ctlMSG.Text;
+			objSmsMessage.Recipient 	= ctlRecipient.Text;
 			
 			objHttpProtocol.Clear();
 			objHttpProtocol.ProviderHost            = ctlServer.Text;
@@ -121,10 +121,10 @@ namespace smspagercsharp
 			string strAccount = "";
 			string strPass = "";
 			GetSmsDemoAccountInfo( ref strAccount, ref strPass );
-			objHttpProtocol.URLText					= ctlTemplateText.Text.ToString().Replace( "%PASSWORD%", strPass );
-			objHttpProtocol.URLUnicode				= ctlTemplateUnicode.Text.ToString().Replace( "%PASSWORD%", strPass );
-			objHttpProtocol.ProviderSuccessResponse = ctlSuccessResponse.Text.ToString();
-			objHttpProtocol.ProviderErrorResponse	= ctlErrorResponse.Text.ToString();
+			objHttpProtocol.URLText					= ctlTemplateText.Text.Replace( "%PASSWORD%", strPass );
+			objHttpProtocol.URLUnicode				= ctlTemplateUnicode.Text.Replace( "%PASSWORD%", strPass );
+			objHttpProtocol.ProviderSuccessResponse = ctlSuccessResponse.Text;
+			objHttpProtocol.ProviderErrorResponse	= ctlErrorResponse.Text;
 
 			object oMsg = objSmsMessage;
 			objHttpProtocol.Send( ref oMsg );

@@ -85,8 +85,8 @@ namespace smspagercsharp
 
 		private void ctlSendMessage_Click(object sender, System.EventArgs e)
 		{
-            objSmsMessage.Recipient	                    = ctlRecipient.Text.ToString();
-            objSmsMessage.Data		                    = ctlMessage.Text.ToString();
+            objSmsMessage.Recipient	                    = ctlRecipient.Text;
+            objSmsMessage.Data		                    = ctlMessage.Text;
             objSmsMessage.Format		                = ctlUnicode.Checked ? objConstants.asMESSAGEFORMAT_UNICODE : objConstants.asMESSAGEFORMAT_TEXT;
             objSmsMessage.RequestDeliveryStatus		    = 0;
 
@@ -96,14 +96,14 @@ namespace smspagercsharp
             // An empty or non-numeric port goes to the control as 0
             int.TryParse(ctlServerPort.Text, out numPort);
             objSmppProtocol.ServerPort	                = numPort;
-            string strAccount = ctlSystemID.Text.ToString();
-            string strPass = ctlSystemPassword.Text.ToString();
+            string strAccount = ctlSystemID.Text;
+            string strPass = ctlSystemPassword.Text;
             if ( strAccount == "" )
                 GetSmsDemoAccountInfo( ref strAccount, ref strPass );
             objSmppProtocol.SystemID		            = strAccount;
             objSmppProtocol.SystemPassword 	            = strPass;
-            objSmppProtocol.SystemType 		            = ctlSystemType.Text.ToString();
-            objSmppProtocol.SystemSourceAddress	        = ctlSourceAddress.Text.ToString();
+            objSmppProtocol.SystemType 		            = ctlSystemType.Text;
+            objSmppProtocol.SystemSourceAddress	        = ctlSourceAddress.Text;
 
             objSmppProtocol.SystemMode                  = objConstants.asSMPPMODE_TRANSMITTER;
 
