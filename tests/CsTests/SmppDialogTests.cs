@@ -20,11 +20,9 @@ namespace CsTests
                 Assert.Equal("v 3.4|10000|", Advanced(f, d => { d.ctlInterfaceVersion.SelectedIndex = 2; d.ctlSystemType.Text = "demo"; d.ctlCharacterSet.SelectedIndex = 3; return d.btnOK; }));
                 Assert.Equal("v 5.0|10000|demo", Advanced(f, d => { d.ctlSystemType.Text = "dropped"; return d.btnCancel; }));
                 Assert.Equal("v 5.0|10000|demo", Advanced(f, d => d.btnCancel));
-                SmsSmppAdvancedForm objAdvanced = Ui.OpenBy<SmsSmppAdvancedForm>(f.ctlAdvancedProviderSettings);
-                Ui.Invoke(() => { objAdvanced.ctlInterfaceVersion.SelectedIndex = 0; objAdvanced.ctlServerTimeout.Text = ""; });
-                Ui.Click(objAdvanced.btnOK);
-                Assert.True(objAdvanced.Visible);
-                Ui.Click(objAdvanced.btnCancel);
+                bool bStayedOpen = false;
+                Advanced(f, d => { d.ctlInterfaceVersion.SelectedIndex = 0; d.ctlServerTimeout.Text = ""; d.btnOK.PerformClick(); bStayedOpen = d.Visible; return d.btnCancel; });
+                Assert.True(bStayedOpen);
                 Assert.Equal("v 5.0|10000|demo", Advanced(f, d => d.btnCancel));
             });
         }
